@@ -58,4 +58,43 @@ Partial Public Class TranscriptiScan
         End If
     End Sub
 #End Region
+#Region "Functions"
+    ' True when the registry key holds a value of that name.
+    Private Function DoesKeyExists(ByVal strKey As String, ByVal strValue As String) As Boolean
+        Return My.Computer.Registry.GetValue(strKey, strValue, Nothing) IsNot Nothing
+    End Function
+    ' A folder that is missing or can't be read holds no files and no folders.
+    Private Function DoFilesExists(ByVal strDir As String) As Boolean
+        Try
+            Return My.Computer.FileSystem.GetFiles(strDir).Count <> 0
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+    Private Function DoFoldersExists(ByVal strDir As String) As Boolean
+        Try
+            Return My.Computer.FileSystem.GetDirectories(strDir).Count <> 0
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+    ' True when the file can't be opened for reading now: locked, denied or missing.
+    Private Function IsFileInUse(ByVal strPath As String) As Boolean
+        Try
+            IO.File.Open(strPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read).Close()
+            Return False
+        Catch ex As Exception
+            Return True
+        End Try
+    End Function
+    ' True when the folder's files can't be listed.
+    Private Function IsFolderInUse(ByVal strDir As String) As Boolean
+        Try
+            My.Computer.FileSystem.GetFiles(strDir)
+            Return False
+        Catch ex As Exception
+            Return True
+        End Try
+    End Function
+#End Region
 End Class
