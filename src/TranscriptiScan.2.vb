@@ -269,7 +269,32 @@ quick:
                                     If DoFilesExists(myFolder) = True Then
                                         For Each myFile In My.Computer.FileSystem.GetFiles _
                                                (myFolder)
-                                            If IsFileInUse(myFile) = False Then
+                                            lngNumber = 0
+                                            strOwner1 = "B"
+                                            strDestination = "B"
+                                            If LstIgnore.Items.Count <> 0 Then
+                                                Do While strOwner1 <> "A"
+
+                                                    If InStr(LstIgnore.Items.Item(lngNumber).Text, "*") > 0 Then
+                                                        If InStr(LCase(myFile), Split(LCase(LstIgnore.Items.Item(lngNumber).Text), "\" & "*")(0)) = 0 Then
+                                                        Else
+                                                            strDestination = "A"
+                                                        End If
+
+                                                    Else
+                                                        If LCase(myFile) = LCase(LstIgnore.Items.Item(lngNumber).Text) Then
+                                                            strDestination = "A"
+                                                        End If
+                                                    End If
+                                                    lngNumber = lngNumber + 1
+                                                    If lngNumber >= LstIgnore.Items.Count Then
+                                                        lngNumber = 0
+                                                        strOwner1 = "A"
+                                                    End If
+                                                    Application.DoEvents()
+                                                Loop
+                                            End If
+                                            If strDestination <> "A" AndAlso IsFileInUse(myFile) = False Then
                                                 LstFiles.Items.Add(myFile)
                                                 strCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
                                                 lblFiles.Text = "Total Files: " & strCount

@@ -292,7 +292,31 @@ Partial Public Class TranscriptiScan
                                         If Not IsFolderInUse(Directory) Then
                                             If DoFilesExists(Directory) Then
                                                 For Each File4 As String In My.Computer.FileSystem.GetFiles(Directory)
-                                                    If IsFileInUse(File4) = False Then
+                                                    iv = 0
+                                                    pl4 = "B"
+                                                    ignore = "B"
+                                                    If Not LstIgnore.Items.Count = 0 Then
+                                                        Do Until pl4 = "A"
+                                                            If InStr(LstIgnore.Items(iv).Text, "*") > 0 Then
+                                                                If InStr(LCase(File4), Split(LCase(LstIgnore.Items(iv).Text), "\*")(0)) = 0 Then
+                                                                Else
+                                                                    ignore = "A"
+                                                                End If
+                                                            Else
+                                                                If Not LCase(File4) = LCase(LstIgnore.Items(iv).Text) Then
+                                                                Else
+                                                                    ignore = "A"
+                                                                End If
+                                                            End If
+                                                            iv = iv + 1
+                                                            If iv >= LstIgnore.Items.Count Then
+                                                                iv = 0
+                                                                pl4 = "A"
+                                                            End If
+                                                            Application.DoEvents()
+                                                        Loop
+                                                    End If
+                                                    If Not ignore = "A" AndAlso IsFileInUse(File4) = False Then
                                                         LstFiles.Items.Add(File4)
                                                         intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
                                                         lblFiles.Text = "Total Files: " & intNum
@@ -1599,6 +1623,36 @@ NotFile:
                 End If
             End If
         End If
+    End Sub
+#End Region
+#Region "Duration Timer"
+    ' Counts the scan's running time in strS, strM and strH and shows it as hh:mm:ss.
+    Private Sub tmrDuration_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrDuration.Tick
+        strS = strS + 1
+        If strS = 60 Then strS = 0 : strM = strM + 1
+        If strM = 60 Then strM = 0 : strH = strH + 1
+        lblDuration.Text = Format(Int(strH), "00") & ":" & Format(Int(strM), "00") & ":" & Format(Int(strS), "00")
+    End Sub
+#End Region
+#Region "Process Timer"
+    ' Adds each running process that LstProcess does not list yet, in the columns Load uses. A
+    ' process whose main module can't be read is skipped.
+    Private Sub tmrProcess_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrProcess.Tick
+        For Each MyProcess As Process In System.Diagnostics.Process.GetProcesses
+            Dim strListed As String = "B"
+            For Each MyItem As ListViewItem In LstProcess.Items
+                If MyItem.SubItems(1).Text = CStr(MyProcess.Id) Then strListed = "A"
+            Next
+            If strListed <> "A" Then
+                Try
+                    Dim strRoot As String = MyProcess.MainModule.FileName
+                    LstProcess.Items.Add(MyProcess.ProcessName & ".exe")
+                    LstProcess.Items(LstProcess.Items.Count - 1).SubItems.Add(MyProcess.Id)
+                    LstProcess.Items(LstProcess.Items.Count - 1).SubItems.Add(strRoot)
+                Catch ex As Exception
+                End Try
+            End If
+        Next
     End Sub
 #End Region
 #End Region

@@ -29,22 +29,22 @@ Partial Public Class TranscriptiScan
                             ' forward below, makes the next pass read the row that moved into this
                             ' slot.
                             n = n - 1
-                            If n >= LstFound.Items.Count - 1 Then
-                                n = 0
-                                strZ = "A"
-                                If LstFound.Items.Count <> 0 Then
-                                    Try
-                                        My.Computer.FileSystem.DeleteFile(LstFound.Items(LstFound.Items.Count - 1).Text)
-                                    Catch ex As Exception
+                        End If
+                        If n >= LstFound.Items.Count - 1 Then
+                            n = 0
+                            strZ = "A"
+                            If LstFound.Items.Count <> 0 AndAlso LstFound.Items(LstFound.Items.Count - 1).Checked = True Then
+                                Try
+                                    My.Computer.FileSystem.DeleteFile(LstFound.Items(LstFound.Items.Count - 1).Text)
+                                Catch ex As Exception
 
-                                    End Try
-                                    Try
-                                        My.Computer.FileSystem.DeleteFile(LstFound.Items(LstFound.Items.Count - 1).SubItems(1).Text)
-                                    Catch ex As Exception
+                                End Try
+                                Try
+                                    My.Computer.FileSystem.DeleteFile(LstFound.Items(LstFound.Items.Count - 1).SubItems(1).Text)
+                                Catch ex As Exception
 
-                                    End Try
-                                    LstFound.Items(LstFound.Items.Count - 1).Remove()
-                                End If
+                                End Try
+                                LstFound.Items(LstFound.Items.Count - 1).Remove()
                             End If
                         End If
                         n = n + 1
@@ -75,18 +75,17 @@ Partial Public Class TranscriptiScan
                             LstIgnore.Items.Add(LstFound.Items(n).SubItems(1).Text)
                             LstIgnore.Items(LstIgnore.Items.Count - 1).Checked = True
                             LstFound.Items(n).Remove()
-                            n = n + 1
-                            If Not n = 0 Then n = n - 1
-                            If n >= LstFound.Items.Count - 1 Then
-                                If LstFound.Items.Count > 0 Then
-                                    LstIgnore.Items.Add(LstFound.Items(LstFound.Items.Count - 1).Text)
-                                    LstIgnore.Items.Add(LstFound.Items(LstFound.Items.Count - 1).SubItems(1).Text)
-                                    LstIgnore.Items(LstIgnore.Items.Count - 1).Checked = True
-                                    LstFound.Items(LstFound.Items.Count - 1).Remove()
-                                    n = 0
-                                End If
-                                strZ = "A"
+                            n = n - 1
+                        End If
+                        If n >= LstFound.Items.Count - 1 Then
+                            If LstFound.Items.Count > 0 AndAlso LstFound.Items(LstFound.Items.Count - 1).Checked = True Then
+                                LstIgnore.Items.Add(LstFound.Items(LstFound.Items.Count - 1).Text)
+                                LstIgnore.Items.Add(LstFound.Items(LstFound.Items.Count - 1).SubItems(1).Text)
+                                LstIgnore.Items(LstIgnore.Items.Count - 1).Checked = True
+                                LstFound.Items(LstFound.Items.Count - 1).Remove()
+                                n = 0
                             End If
+                            strZ = "A"
                         End If
                         n = n + 1
                         Application.DoEvents()
@@ -136,7 +135,7 @@ Partial Public Class TranscriptiScan
             End Select
         End If
     End Sub
-    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd.Click
         Dim n As Integer = 0
         Dim strZ As String = "B"
         fbd2.ShowDialog()
@@ -165,7 +164,7 @@ Partial Public Class TranscriptiScan
         End If
         If LstIgnore.Items.Count <> 0 Then cmdApply.Enabled = True : chkAll2.Enabled = True
     End Sub
-    Private Sub cmdAdd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAdd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd2.Click
         Dim n As Integer = 0
         Dim strZ As String = "B"
         ofd1.ShowDialog()
@@ -188,28 +187,28 @@ Partial Public Class TranscriptiScan
         End If
         If LstIgnore.Items.Count <> 0 Then cmdApply.Enabled = True : chkAll2.Enabled = True
     End Sub
-    Private Sub optM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optM.Click
         ' The three depth values are stored as the strings "1" and "0", and only the chosen one is
         ' "1". Value names must match exactly wherever they are read.
         If optM.Checked = True Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "1000", "1") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "10,000", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "All", "0")
     End Sub
-    Private Sub optH_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optH_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optH.Click
         If optH.Checked = True Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "1000", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "10,000", "1") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "All", "0")
     End Sub
-    Private Sub optC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optC.Click
         If optC.Checked = True Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "1000", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "10,000", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "All", "1")
     End Sub
-    Private Sub optFull_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optFull_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optFull.Click
         ' The four scope flags are mutually exclusive, and exactly one is set to "1".
         If optFull.Checked = True Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "SystemFolders", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "LocalDisk", "1") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "IntelliScan", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "Custom", "0")
     End Sub
-    Private Sub optQuick_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optQuick_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optQuick.Click
         If optQuick.Checked = True Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "SystemFolders", "1") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "LocalDisk", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "IntelliScan", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "Custom", "0")
     End Sub
     Private Sub optIntelli_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optIntelli.Click
         If optIntelli.Checked = True Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "SystemFolders", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "LocalDisk", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "IntelliScan", "1") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "Custom", "0")
     End Sub
-    Private Sub optCustom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optCustom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optCustom.Click
         ' The folder can only be picked while Custom scope is selected.
         If optCustom.Checked = True Then
             cmdBrowse.Enabled = True
@@ -218,7 +217,7 @@ Partial Public Class TranscriptiScan
         End If
         If optCustom.Checked = True Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "SystemFolders", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "LocalDisk", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "IntelliScan", "0") : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "Custom", "1")
     End Sub
-    Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         fbd1.ShowDialog()
         txtDir.Text = fbd1.SelectedPath
         ' The raw selection is saved first. Each fallback below overwrites both the text box and
@@ -229,10 +228,10 @@ Partial Public Class TranscriptiScan
         If Not Split(txtDir.Text, ":\")(0) = "C" Then MsgBox("Please select a folder on your hard drive.", MsgBoxStyle.Critical, "") : txtDir.Text = "C:\" : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "CustomFolder", txtDir.Text)
         If txtDir.Text = "" Then txtDir.Text = "C:\" : My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TranscriptiScan", "CustomFolder", txtDir.Text)
     End Sub
-    Private Sub LstIgnore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LstIgnore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LstIgnore.Click
         If LstIgnore.Items.Count <> 0 Then cmdApply.Enabled = True
     End Sub
-    Private Sub tmrReminder_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrReminder_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrReminder.Tick
         ' strReminder holds the pending result count as a string. At 0, no reminder is due and the
         ' tick counter does not advance.
         If strReminder = 0 Then Exit Sub

@@ -148,7 +148,7 @@ NextProc:
         strFile = Replace(System.Reflection.Assembly.GetEntryAssembly.Location, fPath, "")
         If My.Computer.FileSystem.FileExists(strFile & "Exclusions") Then
             Dim strTemp, strTemp2, strItem As String
-            strTemp = My.Computer.FileSystem.ReadAllText(strFile & "\Exclusions")
+            strTemp = My.Computer.FileSystem.ReadAllText(strFile & "Exclusions")
             Dim i As Integer = 0
             ' Exclusions is read one character at a time, and each "?" ends an entry. So
             ' "a.exe?b.exe?" gives two checked items. Text after the last "?" is never added, and

@@ -136,7 +136,7 @@ Partial Public Class TranscriptiScan
 
     End Sub
 
-    Private Sub cmdApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdApply.Click
 
 
         Select Case MsgBox("Are you sure that you want to remove the selected items?", MsgBoxStyle.YesNo, "")
@@ -214,7 +214,7 @@ Partial Public Class TranscriptiScan
 
     End Sub
 
-    Private Sub chkAll2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAll2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAll2.Click
         If chkAll2.CheckState = CheckState.Checked Then
             Dim intLoop As Integer
 
@@ -252,7 +252,7 @@ Partial Public Class TranscriptiScan
 
     End Sub
 
-    Private Sub tmrBG_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrBG_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrBG.Tick
 
         ' A missing key or value never equals "1", so a missing setting counts as startup
         ' disabled.
@@ -284,7 +284,7 @@ Partial Public Class TranscriptiScan
     ''' Stops both timers so the boot check runs no further after the first hidden start. Opacity is
     ''' restored while the form stays hidden.
     ''' </summary>
-    Private Sub tmrA_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrA_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrA.Tick
         Me.Visible = False
         Me.Opacity = 100
         tmrBG.Enabled = False
