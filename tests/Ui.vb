@@ -1,0 +1,120 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Drives the program's own form as a user would: on a UI thread of its own, with its settings in
+' the registry, answering its message boxes and dialogs.
+Module Ui
+    Public Const Key As String = "HKEY_CURRENT_USER\Software\TranscriptiScan"
+
+    ' Mono's WinForms keeps to the thread that first used it, so every test body runs on one STA
+    ' thread, in turn, and what it threw is rethrown here.
+    Private ReadOnly work As New System.Collections.Concurrent.BlockingCollection(Of Action)
+
+    Sub RunUi(ByVal body As Action)
+        SyncLock work
+            If uiThread Is Nothing Then
+                uiThread = New Thread(Sub()
+                                          For Each item As Action In work.GetConsumingEnumerable()
+                                              item()
+                                          Next
+                                      End Sub)
+                uiThread.IsBackground = True
+                uiThread.SetApartmentState(ApartmentState.STA)
+                uiThread.Start()
+            End If
+        End SyncLock
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEvent(False)
+        work.Add(Sub()
+                     Try
+                         body()
+                     Catch ex As Exception
+                         failure = ex
+                     Finally
+                         For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                             f.Dispose()
+                         Next
+                         done.Set()
+                     End Try
+                 End Sub)
+        done.WaitOne()
+        If failure IsNot Nothing Then Throw New Exception(failure.ToString())
+    End Sub
+    Private uiThread As Thread
+
+    ' Pumps messages until the condition holds; False when the time ran out.
+    Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 30) As Boolean
+        Dim deadline As Date = Now.AddSeconds(seconds)
+        While Not condition()
+            If Now > deadline Then Return False
+            Application.DoEvents()
+            Thread.Sleep(5)
+        End While
+        Return True
+    End Function
+
+    ' Starts from no settings and no Exclusions file, in a folder of the test's own.
+    Function Fresh() As String
+        Dim settings As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\TranscriptiScan")
+        For Each name As String In settings.GetValueNames()
+            settings.DeleteValue(name)
+        Next
+        settings.Close()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "ts-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Environment.CurrentDirectory = dir
+        Return dir
+    End Function
+
+    ' Opens the main window past an accepted licence prompt, as the program starts.
+    Function Open(ParamArray settings() As String) As Global.TranscriptiScan.TranscriptiScan
+        My.Computer.Registry.SetValue(Key, "EULA", "0")
+        For i As Integer = 0 To settings.Length - 1 Step 2
+            My.Computer.Registry.SetValue(Key, settings(i), settings(i + 1))
+        Next
+        Dim f As New Global.TranscriptiScan.TranscriptiScan()
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ' Clicks a check box as the mouse does: it toggles, then raises Click.
+    Sub Click(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ' One tick of a form timer, raised through its Tick event.
+    Sub Tick(ByVal t As System.Windows.Forms.Timer)
+        GetType(System.Windows.Forms.Timer).GetMethod("OnTick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(t, {EventArgs.Empty})
+    End Sub
+
+    ' Answers each message box that opens with the named button and records its text. Other
+    ' modal dialogs (folder and file pickers) are cancelled.
+    Function Answer(ByVal button As String) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                   If f.Modal AndAlso f.Visible Then
+                                       Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                                       If text Is Nothing Then
+                                           f.DialogResult = DialogResult.Cancel
+                                       Else
+                                           texts.Add(CStr(text.GetValue(f)))
+                                           For Each b As Control In f.Controls
+                                               If TypeOf b Is Button AndAlso b.Text.Replace("&", "") = button Then CType(b, Button).PerformClick()
+                                           Next
+                                       End If
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return texts
+    End Function
+
+    Function Setting(ByVal name As String) As Object
+        Return My.Computer.Registry.GetValue(Key, name, Nothing)
+    End Function
+End Module
