@@ -1,24 +1,6 @@
 Public Class ScanTests
-    Shared Function Make(ByVal root As String, ByVal name As String, ByVal content As String) As String
-        Dim p As String = Path.Combine(root, name)
-        Directory.CreateDirectory(Path.GetDirectoryName(p))
-        File.WriteAllText(p, content)
-        Return p
-    End Function
-
-    Shared Function Rows(ByVal f As Global.TranscriptiScan.TranscriptiScan) As List(Of String)
-        Dim l As New List(Of String)
-        For Each i As ListViewItem In f.LstFound.Items
-            Dim pair() As String = {Path.GetFileName(i.Text), Path.GetFileName(i.SubItems(1).Text)}
-            Array.Sort(pair)
-            l.Add(Join(pair, "="))
-        Next
-        l.Sort()
-        Return l
-    End Function
-
     <Fact>
-    Sub CustomFolderScanListsEveryLevelAndReportsEachMatchingPairOnce()
+    Sub CustomFolderScanListsEveryLevelLeavesOutExclusionsAndReportsEachPairOnce()
         RunUi(Sub()
                   Dim dir As String = Fresh()
                   Dim root As String = Path.Combine(dir, "scan")
@@ -29,7 +11,9 @@ Public Class ScanTests
                   Make(root, "L1/b.dat", x)
                   Make(root, "L1/L2a/c.dat", y)
                   Make(root, "L1/L2b/L3/d.dat", y)
-                  File.WriteAllText(Path.Combine(dir, "Exclusions"), skipped & "?")
+                  Dim skipped1 As String = Make(root, "L1/skip1.dat", x)
+                  Dim skipped2 As String = Make(root, "L1/L2a/skip2.dat", x)
+                  File.WriteAllText(Path.Combine(dir, "Exclusions"), skipped & "?" & skipped1 & "?" & skipped2 & "?")
                   Dim f = Open("Custom", "1", "CustomFolder", root)
                   f.cmdScan.PerformClick()
                   Dim listed As New List(Of String)
@@ -74,6 +58,89 @@ Public Class ScanTests
                   Assert.True(f.cmdScan.Visible)
                   Assert.False(f.cmdCancel.Visible)
                   Assert.True(f.optC.Enabled And f.optCustom.Enabled And f.optIntelli.Enabled And f.cmdBrowse.Enabled)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Sub IntelliScanFindsTwoCopiesOfARunningProgram()
+        RunUi(Sub()
+                  Dim dir As String = Fresh()
+                  Dim outside As New List(Of String)
+                  For Each d As String In Directory.GetDirectories("/")
+                      If Not Path.GetTempPath().StartsWith(d & "/") Then outside.Add(d & "\*")
+                  Next
+                  outside.AddRange(Directory.GetFiles("/"))
+                  File.WriteAllText(Path.Combine(dir, "Exclusions"), Join(outside.ToArray(), "?") & "?")
+                  Dim copies As New List(Of Process)
+                  For Each copy As String In {"a/nap", "b/nap"}
+                      Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(dir, copy)))
+                      File.Copy("/bin/sleep", Path.Combine(dir, copy))
+                      Process.Start("chmod", "+x " & Path.Combine(dir, copy)).WaitForExit()
+                      copies.Add(Process.Start(Path.Combine(dir, copy), "60"))
+                  Next
+                  Try
+                      Dim f = Open("IntelliScan", "1")
+                      f.cmdScan.PerformClick()
+                      Dim found As Boolean = False
+                      For Each i As ListViewItem In f.LstFound.Items
+                          If {i.Text, i.SubItems(1).Text}.OrderBy(Function(x) x).SequenceEqual({Path.Combine(dir, "a/nap"), Path.Combine(dir, "b/nap")}) Then found = True
+                      Next
+                      Assert.True(found, Join(Rows(f).ToArray(), ", "))
+                  Finally
+                      For Each c As Process In copies
+                          c.Kill()
+                      Next
+                  End Try
+              End Sub)
+    End Sub
+
+    ' Enough files that comparing every pair takes some seconds.
+    Shared Function Many(ByVal dir As String) As String
+        For n As Integer = 1 To 40
+            Make(dir, "scan/f" & n & ".dat", New String(ChrW(64 + n), 1500))
+        Next
+        Return Path.Combine(dir, "scan")
+    End Function
+
+    <Fact>
+    Sub CancelStopsTheScanAndEnablesTheOptionsAgain()
+        RunUi(Sub()
+                  Dim dir As String = Fresh()
+                  Dim f = Open("Custom", "1", "CustomFolder", Many(dir), "Windows", "1", "All", "1")
+                  Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+                  AddHandler t.Tick, Sub()
+                                         If f.lblStatus.Text.StartsWith("Stage B") Then t.Stop() : f.cmdCancel.PerformClick()
+                                     End Sub
+                  t.Start()
+                  f.cmdScan.PerformClick()
+                  Assert.Equal("...", f.lblStatus.Text)
+                  Assert.True(f.cmdScan.Visible)
+                  Assert.False(f.cmdCancel.Visible)
+                  Assert.True(f.optC.Enabled And f.optH.Enabled And f.optM.Enabled And f.optFull.Enabled And f.optQuick.Enabled And f.optCustom.Enabled And f.optIntelli.Enabled And f.cmdBrowse.Enabled)
+                  Assert.True(f.chkWindows.Enabled)
+                  Assert.False(f.chkSystem.Enabled Or f.chkSystem32.Enabled)
+                  Assert.False(f.LstFound.Visible)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Sub DurationCountsWhileTheScanRunsAndStopsWhenItEnds()
+        RunUi(Sub()
+                  Dim dir As String = Fresh()
+                  Dim f = Open("Custom", "1", "CustomFolder", Many(dir), "All", "1")
+                  Dim seen As New List(Of String)
+                  Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+                  AddHandler t.Tick, Sub()
+                                         If Not seen.Contains(f.lblDuration.Text) Then seen.Add(f.lblDuration.Text)
+                                     End Sub
+                  t.Start()
+                  f.cmdScan.PerformClick()
+                  t.Stop()
+                  Assert.Contains("00:00:01", seen)
+                  Assert.Contains("00:00:02", seen)
+                  Dim shown As String = f.lblDuration.Text
+                  WaitFor(Function() False, 1.5)
+                  Assert.Equal(shown, f.lblDuration.Text)
               End Sub)
     End Sub
 End Class

@@ -33,6 +33,10 @@ Module Ui
                      Catch ex As Exception
                          failure = ex
                      Finally
+                         For Each t As System.Windows.Forms.Timer In timers
+                             t.Stop()
+                         Next
+                         timers.Clear()
                          For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
                              f.Dispose()
                          Next
@@ -43,6 +47,7 @@ Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.ToString())
     End Sub
     Private uiThread As Thread
+    Private ReadOnly timers As New List(Of System.Windows.Forms.Timer)
 
     ' Pumps messages until the condition holds; False when the time ran out.
     Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 30) As Boolean
@@ -90,8 +95,8 @@ Module Ui
         GetType(System.Windows.Forms.Timer).GetMethod("OnTick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(t, {EventArgs.Empty})
     End Sub
 
-    ' Answers each message box that opens with the named button and records its text. Other
-    ' modal dialogs (folder and file pickers) are cancelled.
+    ' Answers the next message box with the named button and records its text. Modal dialogs
+    ' opened before it (folder and file pickers) are cancelled.
     Function Answer(ByVal button As String) As List(Of String)
         Dim texts As New List(Of String)
         Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
@@ -104,14 +109,43 @@ Module Ui
                                        Else
                                            texts.Add(CStr(text.GetValue(f)))
                                            For Each b As Control In f.Controls
-                                               If TypeOf b Is Button AndAlso b.Text.Replace("&", "") = button Then CType(b, Button).PerformClick()
+                                               If TypeOf b Is Button AndAlso b.Text.Replace("&", "") = button Then t.Stop() : CType(b, Button).PerformClick()
                                            Next
                                        End If
                                    End If
                                Next
                            End Sub
+        timers.Add(t)
         t.Start()
         Return texts
+    End Function
+
+    Function Make(ByVal root As String, ByVal name As String, ByVal content As String) As String
+        Dim p As String = Path.Combine(root, name)
+        Directory.CreateDirectory(Path.GetDirectoryName(p))
+        File.WriteAllText(p, content)
+        Return p
+    End Function
+
+    ' The result rows, each as its two file names in order, sorted.
+    Function Rows(ByVal f As Global.TranscriptiScan.TranscriptiScan) As List(Of String)
+        Dim l As New List(Of String)
+        For Each i As ListViewItem In f.LstFound.Items
+            Dim pair() As String = {Path.GetFileName(i.Text), Path.GetFileName(i.SubItems(1).Text)}
+            Array.Sort(pair)
+            l.Add(Join(pair, "="))
+        Next
+        l.Sort()
+        Return l
+    End Function
+
+    ' The entries of the exclusion list.
+    Function Excluded(ByVal f As Global.TranscriptiScan.TranscriptiScan) As List(Of String)
+        Dim l As New List(Of String)
+        For Each i As ListViewItem In f.LstIgnore.Items
+            l.Add(i.Text)
+        Next
+        Return l
     End Function
 
     Function Setting(ByVal name As String) As Object
