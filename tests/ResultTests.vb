@@ -6,7 +6,7 @@ Public Class ResultTests
             Make(dir, "scan/" & c & "2.dat", New String(c(0), 200))
         Next
         Dim f = Open("Custom", "1", "CustomFolder", Path.Combine(dir, "scan"))
-        f.cmdScan.PerformClick()
+        Press(f.cmdScan)
         Assert.Equal(3, f.LstFound.Items.Count)
         Return f
     End Function
@@ -34,12 +34,12 @@ Public Class ResultTests
                       Dim rows As List(Of ListViewItem) = f.LstFound.Items.Cast(Of ListViewItem).ToList()
                       rows(unticked).Checked = False
                       Dim texts = Answer("No")
-                      f.cmdDelete.PerformClick()
+                      Press(f.cmdDelete)
                       Assert.Equal({"Warning! You are about to permanently delete the selected files. Are you sure that you want to proceed?"}, texts.ToArray())
                       Assert.True(rows.All(Function(r) OnDisk(f, r)))
                       Assert.Equal(3, f.LstFound.Items.Count)
                       Answer("Yes")
-                      f.cmdDelete.PerformClick()
+                      Press(f.cmdDelete)
                       For n As Integer = 0 To 2
                           Assert.Equal(n = unticked, OnDisk(f, rows(n)))
                       Next
@@ -61,10 +61,10 @@ Public Class ResultTests
                   Make(dir, "scan/u1.dat", "one of a kind")
                   Make(dir, "scan/u2.dat", "another one")
                   Dim f = Open("Custom", "1", "CustomFolder", Path.Combine(dir, "scan"))
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   Assert.Equal(4, f.LstFound.Items.Count)
                   Dim texts = Answer("Yes")
-                  f.cmdIgnore.PerformClick()
+                  Press(f.cmdIgnore)
                   Assert.Equal({"Are you sure that you want to add the selected items to the exclusion list?"}, texts.ToArray())
                   Assert.Equal(0, f.LstFound.Items.Count)
                   Dim list As List(Of String) = Excluded(f)
@@ -72,7 +72,7 @@ Public Class ResultTests
                       Assert.Equal(1, list.FindAll(Function(e) LCase(e) = LCase(p)).Count)
                   Next
                   Assert.Equal(Join(list.ToArray(), "?") & "?", File.ReadAllText(Path.Combine(dir, "Exclusions")))
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   Assert.Equal({"u1.dat", "u2.dat"}, f.LstFiles.Items.Cast(Of ListViewItem).Select(Function(i) Path.GetFileName(i.Text)).OrderBy(Function(n) n).ToArray())
               End Sub)
     End Sub

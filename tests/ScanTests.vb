@@ -15,7 +15,7 @@ Public Class ScanTests
                   Dim skipped2 As String = Make(root, "L1/L2a/skip2.dat", x)
                   File.WriteAllText(Path.Combine(dir, "Exclusions"), skipped & "?" & skipped1 & "?" & skipped2 & "?")
                   Dim f = Open("Custom", "1", "CustomFolder", root)
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   Dim listed As New List(Of String)
                   For Each i As ListViewItem In f.LstFiles.Items
                       listed.Add(Path.GetFileName(i.Text))
@@ -38,10 +38,10 @@ Public Class ScanTests
                   Make(dir, "scan/q.dat", head & "tail two")
                   Dim f = Open("Custom", "1", "CustomFolder", Path.Combine(dir, "scan"))
                   f.optM.PerformClick()
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   Assert.Equal({"p.dat=q.dat"}, Rows(f).ToArray())
                   f.optC.PerformClick()
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   Assert.Empty(Rows(f))
                   Assert.Equal("Found 0 matching combinations.", f.lblStatus.Text)
               End Sub)
@@ -53,7 +53,7 @@ Public Class ScanTests
                   Dim dir As String = Fresh()
                   Make(dir, "scan/only.dat", "one")
                   Dim f = Open("Custom", "1", "CustomFolder", Path.Combine(dir, "scan"))
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   Assert.Equal("No files found.", f.lblStatus.Text)
                   Assert.True(f.cmdScan.Visible)
                   Assert.False(f.cmdCancel.Visible)
@@ -80,7 +80,7 @@ Public Class ScanTests
                   Next
                   Try
                       Dim f = Open("IntelliScan", "1")
-                      f.cmdScan.PerformClick()
+                      Press(f.cmdScan)
                       Dim found As Boolean = False
                       For Each i As ListViewItem In f.LstFound.Items
                           If {i.Text, i.SubItems(1).Text}.OrderBy(Function(x) x).SequenceEqual({Path.Combine(dir, "a/nap"), Path.Combine(dir, "b/nap")}) Then found = True
@@ -109,10 +109,10 @@ Public Class ScanTests
                   Dim f = Open("Custom", "1", "CustomFolder", Many(dir), "Windows", "1", "All", "1")
                   Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
                   AddHandler t.Tick, Sub()
-                                         If f.lblStatus.Text.StartsWith("Stage B") Then t.Stop() : f.cmdCancel.PerformClick()
+                                         If f.lblStatus.Text.StartsWith("Stage B") Then t.Stop() : Press(f.cmdCancel)
                                      End Sub
                   t.Start()
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   Assert.Equal("...", f.lblStatus.Text)
                   Assert.True(f.cmdScan.Visible)
                   Assert.False(f.cmdCancel.Visible)
@@ -134,7 +134,7 @@ Public Class ScanTests
                                          If Not seen.Contains(f.lblDuration.Text) Then seen.Add(f.lblDuration.Text)
                                      End Sub
                   t.Start()
-                  f.cmdScan.PerformClick()
+                  Press(f.cmdScan)
                   t.Stop()
                   Assert.Contains("00:00:01", seen)
                   Assert.Contains("00:00:02", seen)

@@ -85,6 +85,16 @@ Module Ui
         Return f
     End Function
 
+    ' Brings the button's tab to the front, as a user does, and clicks it.
+    Sub Press(ByVal b As Button)
+        Dim c As Control = b
+        While c IsNot Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+            c = c.Parent
+        End While
+        b.PerformClick()
+    End Sub
+
     ' Clicks a check box as the mouse does: it toggles, then raises Click.
     Sub Click(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
