@@ -23,4 +23,30 @@ Public Class StartTests
                   Assert.True(main.cmdBrowse.Enabled)
               End Sub)
     End Sub
+
+    <Fact>
+    Sub DisagreeingEndsTheProgram()
+        RunUi(Sub()
+                  Dim dir As String = Fresh()
+                  Dim program As Process = StartProgram(dir, "mono", "")
+                  Try
+                      Dim id As String = Split(Output("timeout", "30 xdotool search --sync --name ""TranscriptiScan License Agreement"""), vbLf)(0)
+                      Dim size As New Dictionary(Of String, Integer)
+                      For Each line As String In Output("xdotool", "getwindowgeometry --shell " & id).Split(ChrW(10))
+                          If line.Contains("=") Then size(Split(line, "=")(0)) = CInt(Split(line, "=")(1))
+                      Next
+                      ' The centre of I Disagree, from the prompt's designer layout (414 x 291).
+                      ' It is clicked again until the program ends, in case the first click comes before the
+                      ' prompt takes input.
+                      For n As Integer = 1 To 10
+                          Output("xdotool", "mousemove --window " & id & " " & (364 * size("WIDTH") \ 414) & " " & (267 * size("HEIGHT") \ 291) & " click 1")
+                          If program.WaitForExit(2000) Then Exit For
+                      Next
+                      Assert.True(program.HasExited)
+                      Assert.DoesNotContain("EULA", StoredText())
+                  Finally
+                      If Not program.HasExited Then program.Kill()
+                  End Try
+              End Sub)
+    End Sub
 End Class

@@ -32,17 +32,21 @@ Public Class TrayTests
                   ' Minimising needs a window manager on the display.
                   Dim wm As Process = Process.Start("openbox")
                   Try
+                      Assert.True(WaitFor(Function() Output("xdotool", "get_num_desktops").Trim() <> "", 20), "wm")
                       Dim f = Open()
-                      WaitFor(Function() False, 1)
-                      f.WindowState = FormWindowState.Minimized
-                      Assert.True(WaitFor(Function() Not f.Visible, 5))
-                      Assert.True(f.n1.Visible)
+                      ' The request is made again until the window manager has taken the window.
+                      For n As Integer = 1 To 10
+                          f.WindowState = FormWindowState.Minimized
+                          If WaitFor(Function() Not f.Visible, 1) Then Exit For
+                      Next
+                      Assert.False(f.Visible, "wm exited " & wm.HasExited & " " & f.WindowState.ToString())
+                      Assert.True(f.n1.Visible, "icon")
                       GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.n1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
-                      Assert.True(f.Visible)
+                      Assert.True(f.Visible, "back")
                       Assert.False(f.n1.Visible)
                       Assert.Equal(FormWindowState.Normal, f.WindowState)
                   Finally
-                      wm.Kill()
+                      If Not wm.HasExited Then wm.Kill()
                       wm.WaitForExit()
                   End Try
               End Sub)

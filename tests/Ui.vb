@@ -158,6 +158,30 @@ Module Ui
         Return l
     End Function
 
+    ' The built program in a process of its own, in the folder given, with the tests' settings
+    ' (HOME is shared), started through the command given (mono, or faketime then mono).
+    Function StartProgram(ByVal dir As String, ByVal command As String, ByVal args As String) As Process
+        Dim settings As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\TranscriptiScan")
+        settings.Flush()
+        settings.Close()
+        Dim exe As String = Path.Combine(Path.GetDirectoryName(GetType(Ui).Assembly.Location), "TranscriptiScan.exe")
+        Return Process.Start(New ProcessStartInfo(command, args & " """ & exe & """") With {.WorkingDirectory = dir, .UseShellExecute = False})
+    End Function
+
+    ' What the other process stored: Mono's registry file of the program's key.
+    Function StoredText() As String
+        Dim file As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".mono/registry/CurrentUser/software/transcriptiscan/values.xml")
+        Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
+    End Function
+
+    ' Runs a command and returns what it printed.
+    Function Output(ByVal command As String, ByVal args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo(command, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return text
+    End Function
+
     Function Setting(ByVal name As String) As Object
         Return My.Computer.Registry.GetValue(Key, name, Nothing)
     End Function

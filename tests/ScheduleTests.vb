@@ -1,0 +1,26 @@
+Public Class ScheduleTests
+    ' The clock is set with faketime to ten seconds before the stored time on the stored day, and
+    ' the program runs on its own; the scheduled scan leaves that day's LastScan.
+    <Fact>
+    Sub AScheduledScanRunsAtTheStoredTimeDailyAndWeekly()
+        RunUi(Sub()
+                  Dim day As New Date(2027, 3, 2)
+                  For Each weekly As String In {"0", "1"}
+                      Dim dir As String = Fresh()
+                      Make(dir, "scan/a.dat", "same")
+                      Make(dir, "scan/b.dat", "same")
+                      For Each s As String() In {({"EULA", "0"}), ({"Custom", "1"}), ({"CustomFolder", Path.Combine(dir, "scan")}), ({"Schedule", "1"}), ({"TOD", "2:00 PM"}),
+                                                 ({"Daily", CStr(1 - CInt(weekly))}), ({"Weekly", weekly}), ({"DOY", CStr(day.DayOfYear)}), ({"DOW", CStr(CInt(day.DayOfWeek))})}
+                          My.Computer.Registry.SetValue(Key, s(0), s(1))
+                      Next
+                      Dim program As Process = StartProgram(dir, "faketime", """2027-03-02 13:59:50"" mono")
+                      Try
+                          Assert.True(WaitFor(Function() StoredText().Contains(">03/02/2027<"), 90), weekly)
+                      Finally
+                          program.Kill()
+                          program.WaitForExit()
+                      End Try
+                  Next
+              End Sub)
+    End Sub
+End Class
