@@ -7,9 +7,7 @@ Public Class ScheduleTests
                   Dim day As New Date(2027, 3, 2)
                   For Each weekly As String In {"0", "1"}
                       Dim dir As String = Fresh()
-                      Make(dir, "scan/a.dat", "same")
-                      Make(dir, "scan/b.dat", "same")
-                      For Each s As String() In {({"EULA", "0"}), ({"Custom", "1"}), ({"CustomFolder", Path.Combine(dir, "scan")}), ({"Schedule", "1"}), ({"TOD", "2:00 PM"}),
+                      For Each s As String() In {({"EULA", "0"}), ({"Custom", "1"}), ({"CustomFolder", OnePair(dir)}), ({"Schedule", "1"}), ({"TOD", "2:00 PM"}),
                                                  ({"Daily", CStr(1 - CInt(weekly))}), ({"Weekly", weekly}), ({"DOY", CStr(day.DayOfYear)}), ({"DOW", CStr(CInt(day.DayOfWeek))})}
                           My.Computer.Registry.SetValue(Key, s(0), s(1))
                       Next

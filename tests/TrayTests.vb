@@ -1,12 +1,6 @@
 Imports System.Reflection
 
 Public Class TrayTests
-    Shared Function OnePair(ByVal dir As String) As String
-        Make(dir, "scan/a.dat", "same")
-        Make(dir, "scan/b.dat", "same")
-        Return Path.Combine(dir, "scan")
-    End Function
-
     <Fact>
     Sub HiddenScanGoesToTheTrayAndRemindsOfPendingResultsEverySixtiethTick()
         RunUi(Sub()

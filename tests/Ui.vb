@@ -137,6 +137,13 @@ Module Ui
         Return p
     End Function
 
+    ' Two files with the same content, in a folder of their own.
+    Function OnePair(ByVal dir As String) As String
+        Make(dir, "scan/a.dat", "same")
+        Make(dir, "scan/b.dat", "same")
+        Return Path.Combine(dir, "scan")
+    End Function
+
     ' The result rows, each as its two file names in order, sorted.
     Function Rows(ByVal f As Global.TranscriptiScan.TranscriptiScan) As List(Of String)
         Dim l As New List(Of String)
