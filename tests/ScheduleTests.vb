@@ -13,7 +13,7 @@ Public Class ScheduleTests
                       Next
                       Dim program As Process = StartProgram(dir, "faketime", """2027-03-02 13:59:50"" mono")
                       Try
-                          Assert.True(WaitFor(Function() StoredText().Contains(">03/02/2027<"), 90), weekly)
+                          Assert.True(WaitFor(Function() StoredText(dir).Contains(">03/02/2027<"), 90), weekly)
                       Finally
                           program.Kill()
                           program.WaitForExit()

@@ -30,20 +30,20 @@ Public Class StartTests
                   Dim dir As String = Fresh()
                   Dim program As Process = StartProgram(dir, "mono", "")
                   Try
-                      Dim id As String = Split(Output("timeout", "30 xdotool search --sync --name ""TranscriptiScan License Agreement"""), vbLf)(0)
-                      Dim size As New Dictionary(Of String, Integer)
-                      For Each line As String In Output("xdotool", "getwindowgeometry --shell " & id).Split(ChrW(10))
-                          If line.Contains("=") Then size(Split(line, "=")(0)) = CInt(Split(line, "=")(1))
-                      Next
-                      ' The centre of I Disagree, from the prompt's designer layout (414 x 291).
-                      ' It is clicked again until the program ends, in case the first click comes before the
-                      ' prompt takes input.
+                      ' The centre of I Disagree, from the prompt's designer layout (414 x 291). The
+                      ' prompt is looked up and clicked again until the program ends, in case a click
+                      ' comes before it takes input or Mono makes its window anew.
                       For n As Integer = 1 To 10
-                          Output("xdotool", "mousemove --window " & id & " " & (364 * size("WIDTH") \ 414) & " " & (267 * size("HEIGHT") \ 291) & " click 1")
+                          Dim id As String = Split(Output("timeout", "30 xdotool search --sync --onlyvisible --name ""TranscriptiScan License Agreement"""), vbLf)(0)
+                          Dim size As New Dictionary(Of String, Integer)
+                          For Each line As String In Output("xdotool", "getwindowgeometry --shell " & id).Split(ChrW(10))
+                              If line.Contains("=") Then size(Split(line, "=")(0)) = CInt(Split(line, "=")(1))
+                          Next
+                          If size.ContainsKey("WIDTH") Then Output("xdotool", "mousemove --window " & id & " " & (364 * size("WIDTH") \ 414) & " " & (267 * size("HEIGHT") \ 291) & " click 1")
                           If program.WaitForExit(2000) Then Exit For
                       Next
                       Assert.True(program.HasExited)
-                      Assert.DoesNotContain("EULA", StoredText())
+                      Assert.DoesNotContain("EULA", StoredText(dir))
                   Finally
                       If Not program.HasExited Then program.Kill()
                   End Try

@@ -28,6 +28,11 @@ Public Class TrayTests
                   Try
                       Assert.True(WaitFor(Function() Output("xdotool", "get_num_desktops").Trim() <> "", 20), "wm")
                       Dim f = Open()
+                      ' tmrBG sets Opacity on every tick, and under Mono each set rewrites the window's
+                      ' _NET_WM_STATE, dropping the window manager's minimised mark: it is stopped
+                      ' while the window is minimised, and runs again before it is brought back.
+                      WaitFor(Function() f.Opacity = 1)
+                      f.tmrBG.Stop()
                       ' The request is made again until the window manager has taken the window.
                       For n As Integer = 1 To 10
                           f.WindowState = FormWindowState.Minimized
@@ -35,6 +40,8 @@ Public Class TrayTests
                       Next
                       Assert.False(f.Visible, "wm exited " & wm.HasExited & " " & f.WindowState.ToString())
                       Assert.True(f.n1.Visible, "icon")
+                      f.tmrBG.Start()
+                      WaitFor(Function() False, 0.2)
                       GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.n1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
                       Assert.True(f.Visible, "back")
                       Assert.False(f.n1.Visible)

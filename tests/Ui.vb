@@ -16,6 +16,7 @@ Module Ui
         SyncLock work
             If uiThread Is Nothing Then
                 uiThread = New Thread(Sub()
+                                          EnsureDisplay()
                                           For Each item As Action In work.GetConsumingEnumerable()
                                               item()
                                           Next
@@ -40,6 +41,8 @@ Module Ui
                          For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
                              f.Dispose()
                          Next
+                         ' The windows leave the display now, not at the next test's first message.
+                         Application.DoEvents()
                          done.Set()
                      End Try
                  End Sub)
@@ -47,6 +50,17 @@ Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.ToString())
     End Sub
     Private uiThread As Thread
+
+    ' xvfb-run -a hands on its display even when no server could start there; then the tests start
+    ' their own, on a free display, and connect to it at once: it ends when this process lets go.
+    Private Sub EnsureDisplay()
+        If Output("xdotool", "getdisplaygeometry") = "" Then
+            Dim server As Process = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1 -terminate -nolisten tcp -screen 0 1280x1024x24") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Environment.SetEnvironmentVariable("DISPLAY", ":" & server.StandardOutput.ReadLine())
+            server.BeginErrorReadLine()
+        End If
+        Application.DoEvents()
+    End Sub
     Private ReadOnly timers As New List(Of System.Windows.Forms.Timer)
 
     ' Pumps messages until the condition holds; False when the time ran out.
@@ -165,20 +179,33 @@ Module Ui
         Return l
     End Function
 
-    ' The built program in a process of its own, in the folder given, with the tests' settings
-    ' (HOME is shared), started through the command given (mono, or faketime then mono).
+    ' The built program in a process of its own, in the folder given, started through the command
+    ' given (mono, or faketime then mono). Its HOME is that folder, so that its Mono registry is its
+    ' own: it starts from the tests' settings, written there as Mono's registry file of the key, and
+    ' no later save of this process's registry writes over what it stores.
     Function StartProgram(ByVal dir As String, ByVal command As String, ByVal args As String) As Process
         Dim settings As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\TranscriptiScan")
-        settings.Flush()
+        Dim values As New XElement("values")
+        For Each name As String In settings.GetValueNames()
+            values.Add(New XElement("value", New XAttribute("name", name), New XAttribute("type", "string"), CStr(settings.GetValue(name))))
+        Next
         settings.Close()
+        Directory.CreateDirectory(Path.GetDirectoryName(StoredFile(dir)))
+        values.Save(StoredFile(dir))
         Dim exe As String = Path.Combine(Path.GetDirectoryName(GetType(Ui).Assembly.Location), "TranscriptiScan.exe")
-        Return Process.Start(New ProcessStartInfo(command, args & " """ & exe & """") With {.WorkingDirectory = dir, .UseShellExecute = False})
+        Dim start As New ProcessStartInfo(command, args & " """ & exe & """") With {.WorkingDirectory = dir, .UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = dir
+        Return Process.Start(start)
     End Function
 
-    ' What the other process stored: Mono's registry file of the program's key.
-    Function StoredText() As String
-        Dim file As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".mono/registry/CurrentUser/software/transcriptiscan/values.xml")
-        Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
+    ' Mono's registry file of the program's key, under the HOME given.
+    Function StoredFile(ByVal home As String) As String
+        Return Path.Combine(home, ".mono/registry/CurrentUser/software/transcriptiscan/values.xml")
+    End Function
+
+    ' What the program in the folder given stored.
+    Function StoredText(ByVal dir As String) As String
+        Return If(File.Exists(StoredFile(dir)), File.ReadAllText(StoredFile(dir)), "")
     End Function
 
     ' Runs a command and returns what it printed.
