@@ -15,6 +15,8 @@ Public Class ScheduleTests
                       Try
                           Assert.True(WaitFor(Function() StoredText(dir).Contains(">03/02/2027<"), 90), weekly)
                       Finally
+                          ' faketime runs the program as its child: both are ended.
+                          Output("pkill", "-P " & program.Id)
                           program.Kill()
                           program.WaitForExit()
                       End Try

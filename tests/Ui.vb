@@ -16,7 +16,7 @@ Module Ui
         SyncLock work
             If uiThread Is Nothing Then
                 uiThread = New Thread(Sub()
-                                          EnsureDisplay()
+                                          StartDisplay()
                                           For Each item As Action In work.GetConsumingEnumerable()
                                               item()
                                           Next
@@ -51,14 +51,13 @@ Module Ui
     End Sub
     Private uiThread As Thread
 
-    ' xvfb-run -a hands on its display even when no server could start there; then the tests start
-    ' their own, on a free display, and connect to it at once: it ends when this process lets go.
-    Private Sub EnsureDisplay()
-        If Output("xdotool", "getdisplaygeometry") = "" Then
-            Dim server As Process = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1 -terminate -nolisten tcp -screen 0 1280x1024x24") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            Environment.SetEnvironmentVariable("DISPLAY", ":" & server.StandardOutput.ReadLine())
-            server.BeginErrorReadLine()
-        End If
+    ' The tests' own Xvfb, on a display it finds free, connected to at once: it ends when this
+    ' process lets go of it. (xvfb-run -a can hand on a display that another user's server holds,
+    ' and then fails.)
+    Private Sub StartDisplay()
+        Dim server As Process = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1 -terminate -nolisten tcp -screen 0 1280x1024x24") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        Environment.SetEnvironmentVariable("DISPLAY", ":" & server.StandardOutput.ReadLine())
+        server.BeginErrorReadLine()
         Application.DoEvents()
     End Sub
     Private ReadOnly timers As New List(Of System.Windows.Forms.Timer)
