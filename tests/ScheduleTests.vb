@@ -15,10 +15,9 @@ Public Class ScheduleTests
                       Try
                           Assert.True(WaitFor(Function() StoredText(dir).Contains(">03/02/2027<"), 90), weekly)
                       Finally
-                          ' faketime runs the program as its child: both are ended.
+                          ' faketime runs the program as its child, and ends with it.
                           Output("pkill", "-P " & program.Id)
-                          program.Kill()
-                          program.WaitForExit()
+                          If Not program.WaitForExit(10000) Then program.Kill()
                       End Try
                   Next
               End Sub)
