@@ -76,7 +76,7 @@ Public Class ScanTests
                       Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(dir, copy)))
                       File.Copy("/bin/sleep", Path.Combine(dir, copy))
                       Process.Start("chmod", "+x " & Path.Combine(dir, copy)).WaitForExit()
-                      copies.Add(Process.Start(Path.Combine(dir, copy), "60"))
+                      copies.Add(Process.Start(Path.Combine(dir, copy), "600"))
                   Next
                   Try
                       Dim f = Open("IntelliScan", "1")
@@ -88,7 +88,7 @@ Public Class ScanTests
                       Assert.True(found, Join(Rows(f).ToArray(), ", "))
                   Finally
                       For Each c As Process In copies
-                          c.Kill()
+                          If Not c.HasExited Then c.Kill()
                       Next
                   End Try
               End Sub)
