@@ -272,10 +272,12 @@ Partial Public Class TranscriptiScan
             Else
                 ' Opacity is clamped to 1.0, so this shows the form fully opaque.
                 Me.Opacity = 100
+                tmrBG.Enabled = False
             End If
 
         Else
             Me.Opacity = 100
+            tmrBG.Enabled = False
         End If
 
     End Sub

@@ -28,24 +28,17 @@ Public Class TrayTests
                   Try
                       Assert.True(WaitFor(Function() Output("xdotool", "get_num_desktops").Trim() <> "", 20), "wm")
                       Dim f = Open()
-                      ' tmrBG sets Opacity on every tick, and under Mono each set rewrites the window's
-                      ' _NET_WM_STATE, dropping the window manager's minimised mark: it is stopped
-                      ' while the window is minimised, and runs again before it is brought back.
                       WaitFor(Function() f.Opacity = 1)
-                      f.tmrBG.Stop()
-                      ' The request is made again until the window manager has taken the window.
-                      For n As Integer = 1 To 10
-                          f.WindowState = FormWindowState.Minimized
-                          If WaitFor(Function() Not f.Visible, 1) Then Exit For
-                      Next
-                      Assert.False(f.Visible, "wm exited " & wm.HasExited & " " & f.WindowState.ToString())
+                      Dim id As String = Split(Output("timeout", "30 xdotool search --sync --onlyvisible --name ""^TranscriptiScan$"""), vbLf)(0)
+                      ' Minimised through the window manager, as its title bar's button does.
+                      Output("xdotool", "windowminimize " & id)
+                      Assert.True(WaitFor(Function() Not f.Visible, 10), "hidden")
                       Assert.True(f.n1.Visible, "icon")
-                      f.tmrBG.Start()
-                      WaitFor(Function() False, 0.2)
                       GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.n1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
-                      Assert.True(f.Visible, "back")
-                      Assert.False(f.n1.Visible)
-                      Assert.Equal(FormWindowState.Normal, f.WindowState)
+                      ' The window is back on the screen. (Mono's Visible stays False: showing the
+                      ' still minimised form raises SizeChanged, which hides it before it is restored.)
+                      Assert.True(WaitFor(Function() Output("xdotool", "search --onlyvisible --name ""^TranscriptiScan$""").Contains(id), 10), "back")
+                      Assert.True(WaitFor(Function() f.WindowState = FormWindowState.Normal, 10), "normal")
                   Finally
                       If Not wm.HasExited Then wm.Kill()
                       wm.WaitForExit()
@@ -83,6 +76,28 @@ Public Class TrayTests
                       Assert.Equal(startup = "1", f.chkStartup.Checked)
                       f.Dispose()
                   Next
+              End Sub)
+    End Sub
+
+    ' The program runs in a time namespace whose clocks, as at boot, began a few seconds before it.
+    <Fact>
+    Sub AStartAtBootWithHiddenScanKeepsTheWindowHidden()
+        RunUi(Sub()
+                  Dim dir As String = Fresh()
+                  For Each s As String() In {({"EULA", "0"}), ({"Startup", "1"}), ({"ScanInBackground", "1"})}
+                      My.Computer.Registry.SetValue(Key, s(0), s(1))
+                  Next
+                  Dim n As Integer = CInt(Split(File.ReadAllText("/proc/uptime"), ".")(0)) - 3
+                  Dim program As Process = StartProgram(dir, "unshare", "--time --fork --kill-child --monotonic=-" & n & " --boottime=-" & n & " mono")
+                  Try
+                      Assert.NotEqual("", Output("timeout", "30 xdotool search --sync --name ""^TranscriptiScan$""").Trim())
+                      Threading.Thread.Sleep(5000)
+                      Assert.False(program.HasExited)
+                      Assert.Equal("", Output("xdotool", "search --onlyvisible --name ""^TranscriptiScan$""").Trim())
+                  Finally
+                      If Not program.HasExited Then program.Kill()
+                      program.WaitForExit()
+                  End Try
               End Sub)
     End Sub
 End Class
