@@ -23,10 +23,11 @@ Public Class TrayTests
     Sub MinimisingHidesToTheTrayAndDoubleClickingTheIconBringsTheWindowBack()
         RunUi(Sub()
                   Fresh()
-                  ' Minimising needs a window manager on the display.
+                  ' Minimising needs a window manager on the display. Without one, xdotool counts 0
+                  ' desktops.
                   Dim wm As Process = Process.Start("openbox")
                   Try
-                      Assert.True(WaitFor(Function() Output("xdotool", "get_num_desktops").Trim() <> "", 20), "wm")
+                      Assert.True(WaitFor(Function() Val(Output("xdotool", "get_num_desktops")) > 0, 20), "wm")
                       Dim f = Open()
                       WaitFor(Function() f.Opacity = 1)
                       Dim id As String = Split(Output("timeout", "30 xdotool search --sync --onlyvisible --name ""^TranscriptiScan$"""), vbLf)(0)
