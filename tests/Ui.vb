@@ -179,9 +179,9 @@ Module Ui
     End Function
 
     ' The built program in a process of its own, in the folder given, started through the command
-    ' given (mono, or faketime or unshare then mono). Its HOME is that folder, so that its Mono registry is its
-    ' own: it starts from the tests' settings, written there as Mono's registry file of the key, and
-    ' no later save of this process's registry writes over what it stores.
+    ' given (mono, or faketime or unshare then mono). Its HOME is that folder, so that its Mono
+    ' registry is its own: it starts from the tests' settings, written there as Mono's registry file
+    ' of the key, and no later save of this process's registry writes over what it stores.
     Function StartProgram(ByVal dir As String, ByVal command As String, ByVal args As String) As Process
         Dim settings As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\TranscriptiScan")
         Dim values As New XElement("values")
