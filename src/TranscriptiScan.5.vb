@@ -64,9 +64,6 @@ Partial Public Class TranscriptiScan
                 Case MsgBoxResult.Yes
                     Dim n As Integer = 0
                     Dim strZ As String = "B"
-                    ' The Exclusions file is truncated before the list is rebuilt. Every path that
-                    ' leaves this method before the write loop below leaves the file empty.
-                    My.Computer.FileSystem.WriteAllText(strFile & "Exclusions", "", False)
                     While Not strZ = "A"
                         If LstFound.Items(n).Checked = True Then
                             ' A found row adds two exclusion entries, its column 0 and column 1
@@ -111,8 +108,8 @@ Partial Public Class TranscriptiScan
                                 If Z >= LstIgnore.Items.Count Then Z = 0 : strZ2 = "A"
                                 Application.DoEvents()
                                 ' strCancel is compared as a number through implicit conversion.
-                                ' Leaving here skips the rewrite, so the truncated Exclusions file
-                                ' stays empty.
+                                ' Leaving here skips the rewrite, so the Exclusions file keeps its
+                                ' earlier entries.
                                 If strCancel = 1 Then Exit Sub
                                 Application.DoEvents()
                             End While
@@ -121,6 +118,8 @@ Partial Public Class TranscriptiScan
                             Application.DoEvents()
                             If strCancel = 1 Then Exit Sub
                         End While
+                        ' The Exclusions file is truncated just before the list is rewritten.
+                        My.Computer.FileSystem.WriteAllText(strFile & "Exclusions", "", False)
                         For n = 0 To LstIgnore.Items.Count - 1
                             ' Entries are joined with "?" and no line breaks. "?" cannot occur in
                             ' a Windows path, so it cannot be confused with path text.

@@ -123,12 +123,12 @@ Partial Public Class TranscriptiScan
         End If
         fbd1.RootFolder = Environment.SpecialFolder.Desktop
         ' Each row holds the name with ".exe" appended, then the process Id, then the main module
-        ' path, in that column order.
+        ' path, in that column order. A main module that can't be read is left out of its row.
         For Each MyProcess As Process In System.Diagnostics.Process.GetProcesses
+            On Error GoTo NextProc
             LstProcess.Items.Add(MyProcess.ProcessName & ".exe")
             LstProcess.Items(LstProcess.Items.Count - 1).SubItems.Add(MyProcess.Id)
             LstProcess.Items(LstProcess.Items.Count - 1).SubItems.Add(MyProcess.MainModule.FileName)
-            On Error GoTo NextProc
 NextProc:
             Resume Next
             Application.DoEvents()
@@ -140,7 +140,7 @@ NextProc:
         fPath = Replace(System.Reflection.Assembly.GetEntryAssembly.Location, "C:\", "")
         While InStr(fPath, "\") <> 0
             fPathII = Split(fPath, "\")(0)
-            fPath = Replace(fPath, fPathII & "\", "")
+            fPath = Replace(fPath, fPathII & "\", "", 1, 1)
             Application.DoEvents()
         End While
         ' Removing that file name from the full path leaves the program folder with its trailing

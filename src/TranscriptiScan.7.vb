@@ -23,6 +23,7 @@ Partial Public Class TranscriptiScan
             Catch ex As Exception
             End Try
         End If
+        If key IsNot Nothing Then key.Close()
     End Sub
 
     Private Sub chkBP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkBP.Click
