@@ -67,6 +67,7 @@ Partial Public Class TranscriptiScan
         Dim strGB As String
         Dim strLeg As String = "B"
         Dim strRestart10 As String
+        Dim stkRestart10 As New Collections.Generic.Stack(Of String)
         tmrDuration.Enabled = True
 
         ' Paused for the length of the scan. Both completion paths at the end turn it back on,
@@ -422,10 +423,9 @@ quick:
                                     strRestart10 = myFol
                                     ' Walks further down from myFol. Each pass lists the files
                                     ' of strRestart10 and then those of each of its
-                                    ' subfolders, leaving strRestart10 on the last subfolder
-                                    ' enumerated. The next pass therefore continues one level
-                                    ' down that subfolder. The loop ends at a folder with no
-                                    ' subfolders.
+                                    ' subfolders, and keeps each subfolder that has subfolders
+                                    ' of its own on stkRestart10. The next pass continues from
+                                    ' the last one kept. The loop ends when none is left.
                                     Do While DoFoldersExists(strRestart10) = True
                                         If DoFilesExists(strRestart10) = True Then
                                             For Each myFile In My.Computer.FileSystem.GetFiles _
@@ -484,10 +484,6 @@ quick:
                                         End If
                                         If IsFolderInUse(strRestart10) = False Then
                                             If DoFoldersExists(strRestart10) = True Then
-                                                ' Reassigning strRestart10 inside this loop does not
-                                                ' change what it enumerates, because the For Each
-                                                ' expression is evaluated once. Only the last value
-                                                ' carries over to the next pass.
                                                 For Each myFo In My.Computer.FileSystem.GetDirectories(strRestart10)
                                                     lngNumber = 0
                                                     strOwner1 = "B"
@@ -575,7 +571,7 @@ quick:
                                                     End If
 
                                                     'get next folder
-                                                    strRestart10 = myFo
+                                                    If DoFoldersExists(myFo) = True Then stkRestart10.Push(myFo)
                                                     Application.DoEvents()
 
                                                 Next
@@ -637,6 +633,7 @@ quick:
                                                 End If
                                             End If
                                         End If
+                                        If stkRestart10.Count <> 0 Then strRestart10 = stkRestart10.Pop() Else strRestart10 = ""
                                         Application.DoEvents()
                                     Loop
                                     Application.DoEvents()
@@ -1070,7 +1067,7 @@ quick2:
                                                     End If
 
                                                     'get next folder
-                                                    strRestart10 = myFo
+                                                    If DoFoldersExists(myFo) = True Then stkRestart10.Push(myFo)
                                                     Application.DoEvents()
                                                 Next
                                             Else
@@ -1129,6 +1126,7 @@ quick2:
                                                     Next
                                                 End If
                                             End If
+                                            If stkRestart10.Count <> 0 Then strRestart10 = stkRestart10.Pop() Else strRestart10 = ""
                                             Application.DoEvents()
                                         Loop
                                         Application.DoEvents()
@@ -1169,17 +1167,19 @@ quick2:
                 n1.ShowBalloonTip(10)
             End If
             lblStatus.Text = "Building file list... Retrieving modules (1/" & lngProcess2 & ")"
+            ' From here on, On Error Resume Next stays in force for the rest of the handler. A
+            ' statement that throws is skipped and execution carries on with the next one. This
+            ' covers Process.Modules, which throws for processes whose modules cannot be read,
+            ' such as system processes or processes of other users, and it also holds in the
+            ' comparison and result stages below. A folder scan never runs this line, so an
+            ' exception there still propagates out of the click handler.
+            On Error Resume Next
             For Each myProcess In System.Diagnostics.Process.GetProcesses()
 
-                ' Process.Modules throws for processes whose modules cannot be read, such as
-                ' system processes or processes of other users. Those errors are skipped only
-                ' once On Error Resume Next below is in force.
                 If myProcess.Modules.Count <> 0 Then
                     For lngModule = 0 To myProcess.Modules.Count - 1
-                        ' The in-use test is on the process's main module file, not on the
-                        ' current module, so all modules of a process are kept or skipped
-                        ' together.
-                        If IsFileInUse(myProcess.MainModule.FileName) Then
+                        ' The in-use test is on the current module's file.
+                        If IsFileInUse(myProcess.Modules.Item(lngModule).FileName) Then
                         Else
                             lngNumber = 0
                             strOwner1 = "B"
@@ -1233,14 +1233,6 @@ quick2:
                         If strCancel = 1 Then
                             Exit Sub
                         End If
-                        ' Once this statement has run, On Error Resume Next stays in force for
-                        ' the rest of the handler. A statement that throws is skipped and
-                        ' execution carries on with the next one, and this also holds in the
-                        ' comparison and result stages below. It only takes effect after the
-                        ' first module has been handled. An exception before that point still
-                        ' propagates out of the click handler. So does any exception in a
-                        ' folder scan, where this line never runs.
-                        On Error Resume Next
                         Application.DoEvents()
                     Next
                 End If
@@ -1366,8 +1358,8 @@ quick2:
             lblFiles.Text = "Total Files: " & strCount
 
             ' Counts the ordered pairs without self pairs, n * n - n. For 4 files this is 16 -
-            ' 4 = 12.
-            pBar1.Maximum = (Int(LstFiles.Items.Count) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count)
+            ' 4 = 12. The count is taken as a Long, and the bar stops at the largest Integer.
+            pBar1.Maximum = Math.Min((Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count), Integer.MaxValue)
 
             n1.Text = "Scan in progress..."
 
@@ -1403,15 +1395,14 @@ quick2:
                     End If
                 End If
                 ' Strips "C:\" and then each leading folder segment in turn until no backslash
-                ' remains. Replace removes every occurrence of the segment, not only the
-                ' first. For example, "C:\Windows\System32\a.dll" ends as "a.dll". The result
+                ' remains. For example, "C:\Windows\System32\a.dll" ends as "a.dll". The result
                 ' is used only for the status text.
                 strProcess6 = strProcess5
                 strProcess7 = Replace(strProcess6, "C:\", "", 1, -1, vbBinaryCompare)
                 strProcess6 = strProcess7
                 Do While InStr(strProcess6, "\") <> 0
                     strProcess7 = Split(strProcess6, "\")(0)
-                    strProcess6 = Replace(strProcess6, strProcess7 & "\", "", 1, -1, vbBinaryCompare)
+                    strProcess6 = Replace(strProcess6, strProcess7 & "\", "", 1, 1, vbBinaryCompare)
                     Application.DoEvents()
                 Loop
                 str3 = strProcess4
@@ -1419,7 +1410,7 @@ quick2:
                 str3 = str4
                 Do While InStr(str3, "\") <> 0
                     str4 = Split(str3, "\")(0)
-                    str3 = Replace(str3, str4 & "\", "", 1, -1, vbBinaryCompare)
+                    str3 = Replace(str3, str4 & "\", "", 1, 1, vbBinaryCompare)
 
                     Application.DoEvents()
                 Loop
@@ -1430,7 +1421,7 @@ quick2:
                 strProcess = CStr(myFinfo.Length)
                 myFinfo2 = My.Computer.FileSystem.GetFileInfo(strProcess4)
                 strProcessA = CStr(myFinfo2.Length)
-                strCount = (Int(LstFiles.Items.Count) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count)
+                strCount = (Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count)
                 strCount = Int(strCount)
 
                 ' Sets how many leading bytes form each key: 1000 for optM, 10000 for optH, or
@@ -1450,11 +1441,11 @@ quick2:
                 If strProgress <> "A" Then
                     str1 = ""
 
-                    ' The key is every byte's decimal value concatenated with no separator.
-                    ' For example, bytes 72 and 105 give "72105". ReadAllBytes loads the whole
+                    ' The key is every byte's decimal value in three digits, concatenated.
+                    ' For example, bytes 72 and 105 give "072105". ReadAllBytes loads the whole
                     ' file into memory even when only the first strChar bytes are used.
                     For Each bytByte In My.Computer.FileSystem.ReadAllBytes(strProcess5)
-                        strText = bytByte
+                        strText = Format(bytByte, "000")
                         If lngNumber < strChar Then
                             str1 = str1 + strText
                             lngNumber = lngNumber + 1
@@ -1490,7 +1481,7 @@ quick2:
                 lblStatus.Text = "Stage B: Comparing " & strProcess6 & " -> " & str3
 
                 For Each bytByte In My.Computer.FileSystem.ReadAllBytes(strProcess4)
-                    strText = bytByte
+                    strText = Format(bytByte, "000")
                     If strCounter10 < strChar Then
                         str2 = str2 + strText
                         strCounter10 = strCounter10 + 1
@@ -1508,7 +1499,7 @@ quick2:
                 ' than Maximum, because the last file is also compared with itself.
                 ' ProgressBar rejects a Value above Maximum, so the bar stops at full.
                 If pBar1.Value < pBar1.Maximum Then pBar1.Value = pBar1.Value + 1
-                strCount = (Int(LstFiles.Items.Count) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count)
+                strCount = (Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count)
                 strDeci = Format(Int(strCount), "###,###,###,###,###,###,###,###,###,###,###,###")
                 ' strResults counts the pairs read, including the current one, so the label
                 ' shows one less. After the first of 4 files' pairs it reads "Completed: 0 of
@@ -1654,7 +1645,7 @@ quick2:
 
                             Do While InStr(strProcess32, "\") <> 0
                                 str33 = Split(strProcess32, "\")(0)
-                                strProcess32 = Replace(strProcess32, str33 & "\", "", 1, -1, vbBinaryCompare)
+                                strProcess32 = Replace(strProcess32, str33 & "\", "", 1, 1, vbBinaryCompare)
                                 Application.DoEvents()
                             Loop
 

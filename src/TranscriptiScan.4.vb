@@ -26,6 +26,7 @@ Partial Public Class TranscriptiScan
         Dim pl2, strProgress, intRead2, strProgressOf, strProgress1, strFizeA, pl, strCS, strProgressOfs, strProgress2, intNum, pl4, strResults, strDoob, strDobbs As String
         Dim strCSC As Integer
         Dim strB, strDob, strFolder, ts1, strDobb, strFizeB, filerr, pBh As String
+        Dim stkFolder As New Collections.Generic.Stack(Of String)
         Dim intFileA, intFileB As Integer
         Dim ff22, ff23 As String
         Dim strCount, strCounter, strVa As Integer
@@ -37,9 +38,9 @@ Partial Public Class TranscriptiScan
         Dim cc33 As Integer
         Dim ccrr1, ccrr2 As String
         Dim cc34 As Integer
-        ' Takes the AM/PM designator from the text of TimeOfDay. This expects that text to contain
-        ' a space followed by the designator; index 1 fails if it does not.
-        strAOP = " " & Split(TimeOfDay, " ")(1)
+        ' Takes the AM/PM designator of TimeOfDay, in the English form the times in cmboTime use,
+        ' whatever the system's time format.
+        strAOP = " " & TimeOfDay.ToString("tt", Globalization.CultureInfo.InvariantCulture)
         If optWeekly.Checked = True Then
             ' With optWeekly checked, the day of the year must also equal strDOY. Otherwise only
             ' the weekday test below applies.
@@ -425,10 +426,10 @@ Partial Public Class TranscriptiScan
                                                 End If
                                             End If
                                             strFolder = File2
-                                            ' strFolder is reassigned inside this loop to the last
-                                            ' subfolder it lists, so each pass goes one level
-                                            ' deeper along that last subfolder only. The loop ends
-                                            ' on a folder that has no subfolders.
+                                            ' Each subfolder listed in this loop that has subfolders
+                                            ' of its own is kept on stkFolder, and the next pass
+                                            ' goes on from the last one kept. The loop ends when
+                                            ' none is left.
                                             Do While DoFoldersExists(strFolder)
                                                 If DoFilesExists(strFolder) Then
                                                     For Each File5 As String In My.Computer.FileSystem.GetFiles(strFolder)
@@ -563,9 +564,7 @@ Partial Public Class TranscriptiScan
                                                                     Next
                                                                 End If
                                                             End If
-                                                            ' Leaves strFolder on the last subfolder enumerated,
-                                                            ' and the enclosing Do While continues from there.
-                                                            strFolder = File6
+                                                            If DoFoldersExists(File6) Then stkFolder.Push(File6)
                                                             Application.DoEvents()
                                                         Next
                                                     Else
@@ -623,6 +622,7 @@ Partial Public Class TranscriptiScan
                                                         End If
                                                     End If
                                                 End If
+                                                If stkFolder.Count <> 0 Then strFolder = stkFolder.Pop() Else strFolder = ""
                                                 Application.DoEvents()
                                             Loop
                                             Application.DoEvents()
@@ -676,7 +676,7 @@ NotSystem:
                     Loop
                 End If
                 ' The System32 listing follows the same fixed shape as the folder walk above,
-                ' including the descent along the last subfolder.
+                ' including the descent through the subfolders kept on stkFolder.
                 If Not ignore = "A" Then
                     folders = My.Computer.FileSystem.GetDirectories(Path)
                     If DoFilesExists(Path) Then
@@ -1027,10 +1027,9 @@ NotSystem:
                                                         Next
                                                     End If
                                                 End If
-                                                ' As with File6 above, strFolder ends on the last
-                                                ' subfolder listed, and the next pass descends into
-                                                ' it.
-                                                strFolder = File7
+                                                ' As with File6 above, a subfolder with subfolders
+                                                ' is kept for a later pass.
+                                                If DoFoldersExists(File7) Then stkFolder.Push(File7)
                                                 Application.DoEvents()
                                             Next
                                         Else
@@ -1087,6 +1086,7 @@ NotSystem:
                                                 Next
                                             End If
                                         End If
+                                        If stkFolder.Count <> 0 Then strFolder = stkFolder.Pop() Else strFolder = ""
                                         Application.DoEvents()
                                     Loop
                                     Application.DoEvents()
@@ -1114,12 +1114,18 @@ NotQuick:
                     n1.ShowBalloonTip(10)
                 End If
                 lblStatus.Text = "Building file list... Retrieving modules (1/" & strCounter & ")"
+                ' From here until the Sub returns, any run-time error continues with the next
+                ' statement. That covers Process.Modules of processes whose modules cannot be
+                ' read, the rest of the module loop, the de-duplication, and the whole comparison
+                ' and results stage. Folder scans reach NotFile without passing here, so their
+                ' comparison stage runs with no error handler.
+                On Error Resume Next
                 For Each myproc2 As Process In System.Diagnostics.Process.GetProcesses
                     If Not myproc2.Modules.Count = 0 Then
                         ' The same module path appears once for every process that loads it, which
                         ' is why the list is de-duplicated after this loop.
                         For intPERS = 0 To myproc2.Modules.Count - 1
-                            If IsFileInUse(myproc2.MainModule.FileName) = False Then
+                            If IsFileInUse(myproc2.Modules(intPERS).FileName) = False Then
                                 iv = 0
                                 pl4 = "B"
                                 ignore = "B"
@@ -1165,12 +1171,6 @@ NotQuick:
                             If strCancel = 1 Then
                                 Exit Sub
                             End If
-                            ' From the first time this line runs until the Sub returns, any
-                            ' run-time error continues with the next statement. That covers the
-                            ' rest of the module loop, the de-duplication, and the whole
-                            ' comparison and results stage. Folder scans reach NotFile without
-                            ' passing here, so their comparison stage runs with no error handler.
-                            On Error Resume Next
                             Application.DoEvents()
                         Next
                     End If
@@ -1267,7 +1267,7 @@ NotFile:
                     ' times, because the last file is also paired with itself once. The cap before
                     ' each increment keeps Value at Maximum, and the Completed text shows strCS -
                     ' 1, so it ends at 12 of 12.
-                    pBar1.Maximum = Int(LstFiles.Items.Count) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count)
+                    pBar1.Maximum = Math.Min(Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count), Integer.MaxValue)
                     n1.Text = "Scan in progress..."
                     Do Until pl = "A"
                         fileA = LstFiles.Items(intFileA).Text
@@ -1300,7 +1300,7 @@ NotFile:
                         f22 = f23
                         Do While InStr(f22, "\")
                             f23 = Split(f22, "\")(0)
-                            f22 = Replace(f22, f23 & "\", "")
+                            f22 = Replace(f22, f23 & "\", "", 1, 1)
                             Application.DoEvents()
                         Loop
                         ff22 = filerr
@@ -1308,14 +1308,14 @@ NotFile:
                         ff22 = ff23
                         Do While InStr(ff22, "\")
                             ff23 = Split(ff22, "\")(0)
-                            ff22 = Replace(ff22, ff23 & "\", "")
+                            ff22 = Replace(ff22, ff23 & "\", "", 1, 1)
                             Application.DoEvents()
                         Loop
                         Dim finfoa As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileA)
                         strFizeA = finfoa.Length
                         Dim finfoo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filerr)
                         strFizeB = finfoo.Length
-                        strProgressOf = Int(LstFiles.Items.Count) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count)
+                        strProgressOf = Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count)
                         strProgressOf = Int(strProgressOf)
                         ' Sample size in bytes: 1000 for optM, 10000 for optH, and the whole file
                         ' for optC. In the sampled modes, two files at least that long that share
@@ -1341,11 +1341,11 @@ NotFile:
                             ' ReadAllBytes loads the whole file into memory in every mode.
                             ' intRead1 only limits how many of its bytes go into strFileb.
                             Dim MyFileA As Byte() = My.Computer.FileSystem.ReadAllBytes(fileA)
-                            ' Each byte is appended as its decimal text with no separator, so
-                            ' bytes 7, 200, 13 become "720013". The B side below is built the same
+                            ' Each byte is appended as its decimal text in three digits, so
+                            ' bytes 7, 200, 13 become "007200013". The B side below is built the same
                             ' way, and the two strings are compared as text at the match test.
                             For Each Byte_ As Byte In MyFileA
-                                Dim StrCode As String = CStr(Byte_)
+                                Dim StrCode As String = Format(Byte_, "000")
                                 If strProgress < intRead1 Then
                                     strFileb = strFileb & StrCode
                                     strProgress = strProgress + 1
@@ -1385,7 +1385,7 @@ NotFile:
                         lblStatus.Text = "Stage B: Comparing " & f22 & " -> " & ff22
                         Dim MyFile As Byte() = My.Computer.FileSystem.ReadAllBytes(filerr)
                         For Each Byte_ As Byte In MyFile
-                            Dim StrCode As String = CStr(Byte_)
+                            Dim StrCode As String = Format(Byte_, "000")
                             ' The B side stops at the same count, so both strings cover at most
                             ' intRead1 bytes.
                             If intRead2 < intRead1 Then
@@ -1403,7 +1403,7 @@ NotFile:
                         If pBar1.Value < pBar1.Maximum Then
                             pBar1.Value = pBar1.Value + 1
                         End If
-                        strProgressOf = Int(LstFiles.Items.Count) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count)
+                        strProgressOf = Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count)
                         strProgressOfs = Format(Int(strProgressOf), "###,###,###,###,###,###,###,###,###,###,###,###")
                         strProgress1 = strCS - 1
                         strProgress2 = Format(Int(strProgress1), "###,###,###,###,###,###,###,###,###,###,###,###")
@@ -1512,7 +1512,7 @@ NotFile:
                                     ccrr1 = Replace(LstFound.Items(cc33).Text, "C:\", "")
                                     Do While InStr(ccrr1, "\")
                                         ccrr2 = Split(ccrr1, "\")(0)
-                                        ccrr1 = Replace(ccrr1, ccrr2 & "\", "")
+                                        ccrr1 = Replace(ccrr1, ccrr2 & "\", "", 1, 1)
                                         Application.DoEvents()
                                     Loop
                                     If LCase(ccrr1) = LCase(LstProcess.Items(cc34).Text) Then

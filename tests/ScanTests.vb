@@ -11,6 +11,9 @@ Public Class ScanTests
                   Make(root, "L1/b.dat", x)
                   Make(root, "L1/L2a/c.dat", y)
                   Make(root, "L1/L2b/L3/d.dat", y)
+                  ' Two folders side by side below level 2, each with a subfolder of its own.
+                  Make(root, "L1/L2b/M3/M4/g.dat", "z")
+                  Make(root, "L1/L2b/N3/N4/h.dat", "z")
                   Dim skipped1 As String = Make(root, "L1/skip1.dat", x)
                   Dim skipped2 As String = Make(root, "L1/L2a/skip2.dat", x)
                   File.WriteAllText(Path.Combine(dir, "Exclusions"), skipped & "?" & skipped1 & "?" & skipped2 & "?")
@@ -21,9 +24,9 @@ Public Class ScanTests
                       listed.Add(Path.GetFileName(i.Text))
                   Next
                   listed.Sort()
-                  Assert.Equal({"a.dat", "b.dat", "c.dat", "d.dat", "e.dat"}, listed.ToArray())
-                  Assert.Equal({"a.dat=b.dat", "c.dat=d.dat"}, Rows(f).ToArray())
-                  Assert.Equal("Found 2 matching combinations.", f.lblStatus.Text)
+                  Assert.Equal({"a.dat", "b.dat", "c.dat", "d.dat", "e.dat", "g.dat", "h.dat"}, listed.ToArray())
+                  Assert.Equal({"a.dat=b.dat", "c.dat=d.dat", "g.dat=h.dat"}, Rows(f).ToArray())
+                  Assert.Equal("Found 3 matching combinations.", f.lblStatus.Text)
                   Assert.Equal(Format(Today, "MM/dd/yyyy"), Setting("LastScan"))
                   Assert.True(f.cmdScan.Visible)
               End Sub)
@@ -36,6 +39,9 @@ Public Class ScanTests
                   Dim head As String = New String("h"c, 1000)
                   Make(dir, "scan/p.dat", head & "tail one")
                   Make(dir, "scan/q.dat", head & "tail two")
+                  ' Bytes 1, 23 and 12, 3: their decimal digits alone read alike.
+                  Make(dir, "scan/k.dat", ChrW(1) & ChrW(23))
+                  Make(dir, "scan/m.dat", ChrW(12) & ChrW(3))
                   Dim f = Open("Custom", "1", "CustomFolder", Path.Combine(dir, "scan"))
                   f.optM.PerformClick()
                   Press(f.cmdScan)
