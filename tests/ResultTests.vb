@@ -28,7 +28,7 @@ Public Class ResultTests
 
     <Fact>
     Sub DeleteRemovesOnlyTheTickedPairsAfterYes()
-        For Each unticked As Integer In {1, 0}
+        For Each unticked As Integer In {2, 1, 0}
             RunUi(Sub()
                       Dim f = ThreePairs(Fresh())
                       Dim rows As List(Of ListViewItem) = f.LstFound.Items.Cast(Of ListViewItem).ToList()
@@ -63,9 +63,16 @@ Public Class ResultTests
                   Dim f = Open("Custom", "1", "CustomFolder", Path.Combine(dir, "scan"))
                   Press(f.cmdScan)
                   Assert.Equal(4, f.LstFound.Items.Count)
+                  ' The last row is left out first, then added on its own.
+                  Dim last As ListViewItem = f.LstFound.Items(3)
+                  last.Checked = False
                   Dim texts = Answer("Yes")
                   Press(f.cmdIgnore)
                   Assert.Equal({"Are you sure that you want to add the selected items to the exclusion list?"}, texts.ToArray())
+                  Assert.Equal({last}, f.LstFound.Items.Cast(Of ListViewItem).ToArray())
+                  last.Checked = True
+                  Answer("Yes")
+                  Press(f.cmdIgnore)
                   Assert.Equal(0, f.LstFound.Items.Count)
                   Dim list As List(Of String) = Excluded(f)
                   For Each p As String In paths
