@@ -24,4 +24,33 @@ Public Class ScheduleTests
                   Next
               End Sub)
     End Sub
+
+    ' The scheduled scan's results, read from the names that the program's window gives its labels.
+    <Fact>
+    Sub AScheduledScanListsEveryFolderAndTellsApartFilesThatReadAlike()
+        RunUi(Sub()
+                  Dim dir As String = Fresh()
+                  Dim root As String = Path.Combine(dir, "scan")
+                  ' Two folders side by side below level 2, each with a subfolder of its own; and bytes
+                  ' 1, 23 and 12, 3, whose decimal digits alone read alike.
+                  Make(root, "L1/L2/M3/M4/g.dat", "z")
+                  Make(root, "L1/L2/N3/N4/h.dat", "z")
+                  Make(root, "k.dat", ChrW(1) & ChrW(23))
+                  Make(root, "m.dat", ChrW(12) & ChrW(3))
+                  For Each s As String() In {({"EULA", "0"}), ({"Custom", "1"}), ({"CustomFolder", root}), ({"Schedule", "1"}), ({"TOD", "2:00 PM"}), ({"Daily", "1"})}
+                      My.Computer.Registry.SetValue(Key, s(0), s(1))
+                  Next
+                  ' The clock starts late in the stored minute, so the scans that it repeats end soon.
+                  Dim program As Process = StartProgram(dir, "faketime", """2027-03-02 14:00:45"" mono")
+                  Try
+                      Assert.True(WaitFor(Function() StoredText(dir).Contains(">03/02/2027<"), 60))
+                      For Each label As String In {"Total Files: 4", "Found 1 matching combinations."}
+                          Assert.True(WaitFor(Function() Output("xdotool", "search --name ""^" & label & "$""") <> "", 60), label)
+                      Next
+                  Finally
+                      Output("pkill", "-P " & program.Id)
+                      If Not program.WaitForExit(10000) Then program.Kill()
+                  End Try
+              End Sub)
+    End Sub
 End Class
