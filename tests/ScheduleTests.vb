@@ -9,10 +9,8 @@ Public Class ScheduleTests
                   For Each run As String() In {({"0", "en_US"}), ({"1", "en_US"}), ({"0", "en_GB"})}
                       Dim weekly As String = run(0)
                       Dim dir As String = Fresh()
-                      For Each s As String() In {({"EULA", "0"}), ({"Custom", "1"}), ({"CustomFolder", OnePair(dir)}), ({"Schedule", "1"}), ({"TOD", "2:00 PM"}),
-                                                 ({"Daily", CStr(1 - CInt(weekly))}), ({"Weekly", weekly}), ({"DOY", CStr(day.DayOfYear)}), ({"DOW", CStr(CInt(day.DayOfWeek))})}
-                          My.Computer.Registry.SetValue(Key, s(0), s(1))
-                      Next
+                      Store("EULA", "0", "Custom", "1", "CustomFolder", OnePair(dir), "Schedule", "1", "TOD", "2:00 PM",
+                            "Daily", CStr(1 - CInt(weekly)), "Weekly", weekly, "DOY", CStr(day.DayOfYear), "DOW", CStr(CInt(day.DayOfWeek)))
                       Dim program As Process = StartProgram(dir, "env", "LANG=" & run(1) & ".UTF-8 faketime ""2027-03-02 13:59:50"" mono")
                       Try
                           Assert.True(WaitFor(Function() StoredText(dir).Contains(">03/02/2027<"), 90), Join(run))
@@ -37,9 +35,7 @@ Public Class ScheduleTests
                   Make(root, "L1/L2/N3/N4/h.dat", "z")
                   Make(root, "k.dat", ChrW(1) & ChrW(23))
                   Make(root, "m.dat", ChrW(12) & ChrW(3))
-                  For Each s As String() In {({"EULA", "0"}), ({"Custom", "1"}), ({"CustomFolder", root}), ({"Schedule", "1"}), ({"TOD", "2:00 PM"}), ({"Daily", "1"})}
-                      My.Computer.Registry.SetValue(Key, s(0), s(1))
-                  Next
+                  Store("EULA", "0", "Custom", "1", "CustomFolder", root, "Schedule", "1", "TOD", "2:00 PM", "Daily", "1")
                   ' The clock starts late in the stored minute, so the scans that it repeats end soon.
                   Dim program As Process = StartProgram(dir, "faketime", """2027-03-02 14:00:45"" mono")
                   Try

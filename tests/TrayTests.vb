@@ -85,9 +85,7 @@ Public Class TrayTests
     Sub AStartAtBootWithHiddenScanKeepsTheWindowHidden()
         RunUi(Sub()
                   Dim dir As String = Fresh()
-                  For Each s As String() In {({"EULA", "0"}), ({"Startup", "1"}), ({"ScanInBackground", "1"})}
-                      My.Computer.Registry.SetValue(Key, s(0), s(1))
-                  Next
+                  Store("EULA", "0", "Startup", "1", "ScanInBackground", "1")
                   Dim n As Integer = CInt(Split(File.ReadAllText("/proc/uptime"), ".")(0)) - 3
                   Dim program As Process = StartProgram(dir, "unshare", "--time --fork --kill-child --monotonic=-" & n & " --boottime=-" & n & " mono")
                   Try

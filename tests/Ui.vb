@@ -86,12 +86,17 @@ Module Ui
         Return dir
     End Function
 
-    ' Opens the main window past an accepted licence prompt, as the program starts.
-    Function Open(ParamArray settings() As String) As Global.TranscriptiScan.TranscriptiScan
-        My.Computer.Registry.SetValue(Key, "EULA", "0")
+    ' Stores the settings given, each as its name then its value.
+    Sub Store(ParamArray settings() As String)
         For i As Integer = 0 To settings.Length - 1 Step 2
             My.Computer.Registry.SetValue(Key, settings(i), settings(i + 1))
         Next
+    End Sub
+
+    ' Opens the main window past an accepted licence prompt, as the program starts.
+    Function Open(ParamArray settings() As String) As Global.TranscriptiScan.TranscriptiScan
+        My.Computer.Registry.SetValue(Key, "EULA", "0")
+        Store(settings)
         Dim f As New Global.TranscriptiScan.TranscriptiScan()
         f.Show()
         Application.DoEvents()
