@@ -191,7 +191,7 @@ quick:
                                         lblFiles.Text = "Total Files: " & strCount
                                         myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                        CStr(myDir2.Length) & " B")
+                                        myDir2.Length & " B")
                                         ' Keeps a running total shown in whole megabytes.
                                         ' strKB is bytes / 1024, strMB is whole KB / 1024, and
                                         ' strGB is strMB cut at the ".", so strGB holds
@@ -199,16 +199,16 @@ quick:
                                         ' 5371 / 1024 = 5.245..., shown as "5 MB (0 GB)". The
                                         ' cut at "." takes the integer part only where the
                                         ' current culture prints "." as the decimal separator.
-                                        strBytes = Int(strBytes) + Int(myDir2.Length)
-                                        strKB = Int(strBytes) / Int(1024)
-                                        strMB = Int(strKB) / Int(1024)
+                                        strBytes = Int(strBytes) + myDir2.Length
+                                        strKB = Int(strBytes) / 1024
+                                        strMB = Int(strKB) / 1024
                                         strGB = Split(strMB, ".")(0)
                                         strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                         ' Format with only "#" placeholders returns an empty
                                         ' string for 0, which happens while the total is under
                                         ' 1 MB.
                                         If strText = "" Then strText = 0
-                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                         ' Splitting at ":" keeps the text after "Total Size".
                                         ' On .NET Framework, NotifyIcon limits Text to 63
                                         ' characters, so any wording added here must stay
@@ -301,14 +301,14 @@ quick:
                                                 lblFiles.Text = "Total Files: " & strCount
                                                 myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                CStr(myDir2.Length) & " B")
-                                                strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                strKB = Int(strBytes) / Int(1024)
-                                                strMB = Int(strKB) / Int(1024)
+                                                myDir2.Length & " B")
+                                                strBytes = Int(strBytes) + myDir2.Length
+                                                strKB = Int(strBytes) / 1024
+                                                strMB = Int(strKB) / 1024
                                                 strGB = Split(strMB, ".")(0)
                                                 strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                 If strText = "" Then strText = 0
-                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                 n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                 If strCancel = 1 Then
                                                     Exit Sub
@@ -398,14 +398,14 @@ quick:
                                                             lblFiles.Text = "Total Files: " & strCount
                                                             myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                             LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                            CStr(myDir2.Length) & " B")
-                                                            strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                            strKB = Int(strBytes) / Int(1024)
-                                                            strMB = Int(strKB) / Int(1024)
+                                                            myDir2.Length & " B")
+                                                            strBytes = Int(strBytes) + myDir2.Length
+                                                            strKB = Int(strBytes) / 1024
+                                                            strMB = Int(strKB) / 1024
                                                             strGB = Split(strMB, ".")(0)
                                                             strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                             If strText = "" Then strText = 0
-                                                            lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                            lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                             n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                             If strCancel = 1 Then
                                                                 Exit Sub
@@ -464,14 +464,14 @@ quick:
                                                         lblFiles.Text = "Total Files: " & strCount
                                                         myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                        CStr(myDir2.Length) & " B")
-                                                        strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                        strKB = Int(strBytes) / Int(1024)
-                                                        strMB = Int(strKB) / Int(1024)
+                                                        myDir2.Length & " B")
+                                                        strBytes = Int(strBytes) + myDir2.Length
+                                                        strKB = Int(strBytes) / 1024
+                                                        strMB = Int(strKB) / 1024
                                                         strGB = Split(strMB, ".")(0)
                                                         strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                         If strText = "" Then strText = 0
-                                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                         n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                         If strCancel = 1 Then
                                                             Exit Sub
@@ -550,14 +550,14 @@ quick:
                                                                         lblFiles.Text = "Total Files: " & strCount
                                                                         myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                                        CStr(myDir2.Length) & " B")
-                                                                        strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                                        strKB = Int(strBytes) / Int(1024)
-                                                                        strMB = Int(strKB) / Int(1024)
+                                                                        myDir2.Length & " B")
+                                                                        strBytes = Int(strBytes) + myDir2.Length
+                                                                        strKB = Int(strBytes) / 1024
+                                                                        strMB = Int(strKB) / 1024
                                                                         strGB = Split(strMB, ".")(0)
                                                                         strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                         If strText = "" Then strText = 0
-                                                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                                         n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                                         If strCancel = 1 Then
                                                                             Exit Sub
@@ -614,14 +614,14 @@ quick:
                                                                 lblFiles.Text = "Total Files: " & strCount
                                                                 myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                                CStr(myDir2.Length) & " B")
-                                                                strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                                strKB = Int(strBytes) / Int(1024)
-                                                                strMB = Int(strKB) / Int(1024)
+                                                                myDir2.Length & " B")
+                                                                strBytes = Int(strBytes) + myDir2.Length
+                                                                strKB = Int(strBytes) / 1024
+                                                                strMB = Int(strKB) / 1024
                                                                 strGB = Split(strMB, ".")(0)
                                                                 strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                 If strText = "" Then strText = 0
-                                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                                 n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                                 If strCancel = 1 Then
                                                                     Exit Sub
@@ -718,14 +718,14 @@ quick2:
                                         lblFiles.Text = "Total Files: " & strCount
                                         myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                        CStr(myDir2.Length) & " B")
-                                        strBytes = Int(strBytes) + Int(myDir2.Length)
-                                        strKB = Int(strBytes) / Int(1024)
-                                        strMB = Int(strKB) / Int(1024)
+                                        myDir2.Length & " B")
+                                        strBytes = Int(strBytes) + myDir2.Length
+                                        strKB = Int(strBytes) / 1024
+                                        strMB = Int(strKB) / 1024
                                         strGB = Split(strMB, ".")(0)
                                         strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                         If strText = "" Then strText = 0
-                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                         n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                         If strCancel = 1 Then
                                             Exit Sub
@@ -806,14 +806,14 @@ quick2:
                                                     lblFiles.Text = "Total Files: " & strCount
                                                     myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                    CStr(myDir2.Length) & " B")
-                                                    strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                    strKB = Int(strBytes) / Int(1024)
-                                                    strMB = Int(strKB) / Int(1024)
+                                                    myDir2.Length & " B")
+                                                    strBytes = Int(strBytes) + myDir2.Length
+                                                    strKB = Int(strBytes) / 1024
+                                                    strMB = Int(strKB) / 1024
                                                     strGB = Split(strMB, ".")(0)
                                                     strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                     If strText = "" Then strText = 0
-                                                    lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                    lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                     n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                     If strCancel = 1 Then
                                                         Exit Sub
@@ -896,14 +896,14 @@ quick2:
                                                                 lblFiles.Text = "Total Files: " & strCount
                                                                 myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                                CStr(myDir2.Length) & " B")
-                                                                strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                                strKB = Int(strBytes) / Int(1024)
-                                                                strMB = Int(strKB) / Int(1024)
+                                                                myDir2.Length & " B")
+                                                                strBytes = Int(strBytes) + myDir2.Length
+                                                                strKB = Int(strBytes) / 1024
+                                                                strMB = Int(strKB) / 1024
                                                                 strGB = Split(strMB, ".")(0)
                                                                 strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                 If strText = "" Then strText = 0
-                                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                                 n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                                 If strCancel = 1 Then
                                                                     Exit Sub
@@ -959,14 +959,14 @@ quick2:
                                                             lblFiles.Text = "Total Files: " & strCount
                                                             myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                             LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                            CStr(myDir2.Length) & " B")
-                                                            strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                            strKB = Int(strBytes) / Int(1024)
-                                                            strMB = Int(strKB) / Int(1024)
+                                                            myDir2.Length & " B")
+                                                            strBytes = Int(strBytes) + myDir2.Length
+                                                            strKB = Int(strBytes) / 1024
+                                                            strMB = Int(strKB) / 1024
                                                             strGB = Split(strMB, ".")(0)
                                                             strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                             If strText = "" Then strText = 0
-                                                            lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                            lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                             n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                             If strCancel = 1 Then
                                                                 Exit Sub
@@ -1046,14 +1046,14 @@ quick2:
                                                                         lblFiles.Text = "Total Files: " & strCount
                                                                         myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                                        CStr(myDir2.Length) & " B")
-                                                                        strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                                        strKB = Int(strBytes) / Int(1024)
-                                                                        strMB = Int(strKB) / Int(1024)
+                                                                        myDir2.Length & " B")
+                                                                        strBytes = Int(strBytes) + myDir2.Length
+                                                                        strKB = Int(strBytes) / 1024
+                                                                        strMB = Int(strKB) / 1024
                                                                         strGB = Split(strMB, ".")(0)
                                                                         strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                         If strText = "" Then strText = 0
-                                                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                                        lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                                         n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                                         If strCancel = 1 Then
                                                                             Exit Sub
@@ -1108,14 +1108,14 @@ quick2:
                                                                 lblFiles.Text = "Total Files: " & strCount
                                                                 myDir2 = My.Computer.FileSystem.GetFileInfo(myFile)
                                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add( _
-                                                                CStr(myDir2.Length) & " B")
-                                                                strBytes = Int(strBytes) + Int(myDir2.Length)
-                                                                strKB = Int(strBytes) / Int(1024)
-                                                                strMB = Int(strKB) / Int(1024)
+                                                                myDir2.Length & " B")
+                                                                strBytes = Int(strBytes) + myDir2.Length
+                                                                strKB = Int(strBytes) / 1024
+                                                                strMB = Int(strKB) / 1024
                                                                 strGB = Split(strMB, ".")(0)
                                                                 strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                 If strText = "" Then strText = 0
-                                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                                                                 n1.Text = "Building..." & vbCrLf & "Files: " & strCount & vbCrLf & "Size:" & Split(lblSize.Text, ":")(1)
                                                                 If strCancel = 1 Then
                                                                     Exit Sub
@@ -1219,14 +1219,14 @@ quick2:
                                 ' The size comes from the module's file on disk.
                                 myDir2 = My.Computer.FileSystem.GetFileInfo(myProcess.Modules.Item(lngModule).FileName)
                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(
-                                CStr(myDir2.Length) & " B")
-                                strBytes = Int(strBytes) + Int(myDir2.Length)
-                                strKB = Int(strBytes) / Int(1024)
-                                strMB = Int(strKB) / Int(1024)
+                                myDir2.Length & " B")
+                                strBytes = Int(strBytes) + myDir2.Length
+                                strKB = Int(strBytes) / 1024
+                                strMB = Int(strKB) / 1024
                                 strGB = Split(strMB, ".")(0)
                                 strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                 If strText = "" Then strText = 0
-                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                                lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
 
                             End If
                         End If
@@ -1274,13 +1274,13 @@ quick2:
                             myDir2 = My.Computer.FileSystem.GetFileInfo(strOwner2)
                             ' Subtracts the removed copy so the size total counts each module
                             ' once.
-                            strBytes = Int(strBytes) - Int(myDir2.Length)
-                            strKB = Int(strBytes) / Int(1024)
-                            strMB = Int(strKB) / Int(1024)
+                            strBytes = Int(strBytes) - myDir2.Length
+                            strKB = Int(strBytes) / 1024
+                            strMB = Int(strKB) / 1024
                             strGB = Split(strMB, ".")(0)
                             strText = Format(Int(strGB), "###,###,###,###,###,###,###,###,###,###,###,###")
                             If strText = "" Then strText = 0
-                            lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / Int(1024)), ".")(0) & " GB)"
+                            lblSize.Text = "Total Size: " & strText & " MB (" & Split((Int(strGB) / 1024), ".")(0) & " GB)"
                             LstFiles.Items.Item(lngProcess4).Remove()
                             ' The removed slot is now filled by the next item, and stepping
                             ' back makes the next test look at it.
@@ -1359,7 +1359,7 @@ quick2:
 
             ' Counts the ordered pairs without self pairs, n * n - n. For 4 files this is 16 -
             ' 4 = 12. The count is taken as a Long, and the bar stops at the largest Integer.
-            pBar1.Maximum = Math.Min((Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count), Integer.MaxValue)
+            pBar1.Maximum = Math.Min(CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count, Integer.MaxValue)
 
             n1.Text = "Scan in progress..."
 
@@ -1418,11 +1418,10 @@ quick2:
                 ' File sizes are read for every pair. With optC they set how many bytes each
                 ' key covers.
                 myFinfo = My.Computer.FileSystem.GetFileInfo(strProcess5)
-                strProcess = CStr(myFinfo.Length)
+                strProcess = myFinfo.Length
                 myFinfo2 = My.Computer.FileSystem.GetFileInfo(strProcess4)
-                strProcessA = CStr(myFinfo2.Length)
-                strCount = (Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count)
-                strCount = Int(strCount)
+                strProcessA = myFinfo2.Length
+                strCount = CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count
 
                 ' Sets how many leading bytes form each key: 1000 for optM, 10000 for optH, or
                 ' the whole file for optC. With optM or optH, files that agree on that prefix
@@ -1499,7 +1498,7 @@ quick2:
                 ' than Maximum, because the last file is also compared with itself.
                 ' ProgressBar rejects a Value above Maximum, so the bar stops at full.
                 If pBar1.Value < pBar1.Maximum Then pBar1.Value = pBar1.Value + 1
-                strCount = (Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count)) - Int(LstFiles.Items.Count)
+                strCount = CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count
                 strDeci = Format(Int(strCount), "###,###,###,###,###,###,###,###,###,###,###,###")
                 ' strResults counts the pairs read, including the current one, so the label
                 ' shows one less. After the first of 4 files' pairs it reads "Completed: 0 of
@@ -1667,7 +1666,7 @@ quick2:
             LstFound.Visible = True
             LstFiles.Visible = False
             ' Format returns an empty string for 0 found pairs, hence the fallback.
-            strCount = Format(Int(LstFound.Items.Count), "###,###,###,###,###,###,###,###,###,###,###,###")
+            strCount = Format(LstFound.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
             If strCount = "" Then strCount = 0
             cmdScan.Visible = True
             cmdCancel.Visible = False

@@ -225,14 +225,14 @@ Partial Public Class TranscriptiScan
                                                 ' comparison stage reads it back into ts1 when it
                                                 ' reinserts an item.
                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                strBytes = Int(strBytes) + Int(finfo.Length)
+                                                strBytes = Int(strBytes) + finfo.Length
                                                 ' Bytes become MB in two steps, truncating the KB
                                                 ' value in between. 5,000,000 B / 1024 = 4882.8125;
                                                 ' Int gives 4882; 4882 / 1024 = 4.767...; Split on
                                                 ' "." keeps "4". The GB figure divides that whole MB
                                                 ' value again, so 4 MB shows as 0 GB.
-                                                strDob = Int(strBytes) / Int(1024)
-                                                strDob = Int(strDob) / Int(1024)
+                                                strDob = Int(strBytes) / 1024
+                                                strDob = Int(strDob) / 1024
                                                 strDobb = Split(strDob, ".")(0)
                                                 strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                 ' A pattern made only of "#" prints nothing for
@@ -241,7 +241,7 @@ Partial Public Class TranscriptiScan
                                                 If strDoob = "" Then
                                                     strDoob = 0
                                                 End If
-                                                strDobbs = Int(strDobb) / Int(1024)
+                                                strDobbs = Int(strDobb) / 1024
                                                 lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                 ' Split on ":" takes the text after "Total Size:",
                                                 ' which holds no other colon.
@@ -323,15 +323,15 @@ Partial Public Class TranscriptiScan
                                                         lblFiles.Text = "Total Files: " & intNum
                                                         finfo = My.Computer.FileSystem.GetFileInfo(File4)
                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                        strBytes = Int(strBytes) + Int(finfo.Length)
-                                                        strDob = Int(strBytes) / Int(1024)
-                                                        strDob = Int(strDob) / Int(1024)
+                                                        strBytes = Int(strBytes) + finfo.Length
+                                                        strDob = Int(strBytes) / 1024
+                                                        strDob = Int(strDob) / 1024
                                                         strDobb = Split(strDob, ".")(0)
                                                         strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                         If strDoob = "" Then
                                                             strDoob = 0
                                                         End If
-                                                        strDobbs = Int(strDobb) / Int(1024)
+                                                        strDobbs = Int(strDobb) / 1024
                                                         lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                         n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                         If strCancel = 1 Then
@@ -404,15 +404,15 @@ Partial Public Class TranscriptiScan
                                                                     lblFiles.Text = "Total Files: " & intNum
                                                                     finfo = My.Computer.FileSystem.GetFileInfo(File3)
                                                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                                    strBytes = Int(strBytes) + Int(finfo.Length)
-                                                                    strDob = Int(strBytes) / Int(1024)
-                                                                    strDob = Int(strDob) / Int(1024)
+                                                                    strBytes = Int(strBytes) + finfo.Length
+                                                                    strDob = Int(strBytes) / 1024
+                                                                    strDob = Int(strDob) / 1024
                                                                     strDobb = Split(strDob, ".")(0)
                                                                     strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                     If strDoob = "" Then
                                                                         strDoob = 0
                                                                     End If
-                                                                    strDobbs = Int(strDobb) / Int(1024)
+                                                                    strDobbs = Int(strDobb) / 1024
                                                                     lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                                     n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                     If strCancel = 1 Then
@@ -464,15 +464,15 @@ Partial Public Class TranscriptiScan
                                                                 lblFiles.Text = "Total Files: " & intNum
                                                                 finfo = My.Computer.FileSystem.GetFileInfo(File5)
                                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                                strBytes = Int(strBytes) + Int(finfo.Length)
-                                                                strDob = Int(strBytes) / Int(1024)
-                                                                strDob = Int(strDob) / Int(1024)
+                                                                strBytes = Int(strBytes) + finfo.Length
+                                                                strDob = Int(strBytes) / 1024
+                                                                strDob = Int(strDob) / 1024
                                                                 strDobb = Split(strDob, ".")(0)
                                                                 strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                 If strDoob = "" Then
                                                                     strDoob = 0
                                                                 End If
-                                                                strDobbs = Int(strDobb) / Int(1024)
+                                                                strDobbs = Int(strDobb) / 1024
                                                                 lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                                 n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                 If strCancel = 1 Then
@@ -544,15 +544,15 @@ Partial Public Class TranscriptiScan
                                                                                 lblFiles.Text = "Total Files: " & intNum
                                                                                 finfo = My.Computer.FileSystem.GetFileInfo(File7)
                                                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                                                strBytes = Int(strBytes) + Int(finfo.Length)
-                                                                                strDob = Int(strBytes) / Int(1024)
-                                                                                strDob = Int(strDob) / Int(1024)
+                                                                                strBytes = Int(strBytes) + finfo.Length
+                                                                                strDob = Int(strBytes) / 1024
+                                                                                strDob = Int(strDob) / 1024
                                                                                 strDobb = Split(strDob, ".")(0)
                                                                                 strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                                 If strDoob = "" Then
                                                                                     strDoob = 0
                                                                                 End If
-                                                                                strDobbs = Int(strDobb) / Int(1024)
+                                                                                strDobbs = Int(strDobb) / 1024
                                                                                 lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                                                 n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                                 If strCancel = 1 Then
@@ -601,15 +601,15 @@ Partial Public Class TranscriptiScan
                                                                         lblFiles.Text = "Total Files: " & intNum
                                                                         finfo = My.Computer.FileSystem.GetFileInfo(File7)
                                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                                        strBytes = Int(strBytes) + Int(finfo.Length)
-                                                                        strDob = Int(strBytes) / Int(1024)
-                                                                        strDob = Int(strDob) / Int(1024)
+                                                                        strBytes = Int(strBytes) + finfo.Length
+                                                                        strDob = Int(strBytes) / 1024
+                                                                        strDob = Int(strDob) / 1024
                                                                         strDobb = Split(strDob, ".")(0)
                                                                         strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                         If strDoob = "" Then
                                                                             strDoob = 0
                                                                         End If
-                                                                        strDobbs = Int(strDobb) / Int(1024)
+                                                                        strDobbs = Int(strDobb) / 1024
                                                                         lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                                         n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                         If strCancel = 1 Then
@@ -712,15 +712,15 @@ NotSystem:
                                     lblFiles.Text = "Total Files: " & intNum
                                     finfo = My.Computer.FileSystem.GetFileInfo(File3)
                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                    strBytes = Int(strBytes) + Int(finfo.Length)
-                                    strDob = Int(strBytes) / Int(1024)
-                                    strDob = Int(strDob) / Int(1024)
+                                    strBytes = Int(strBytes) + finfo.Length
+                                    strDob = Int(strBytes) / 1024
+                                    strDob = Int(strDob) / 1024
                                     strDobb = Split(strDob, ".")(0)
                                     strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                     If strDoob = "" Then
                                         strDoob = 0
                                     End If
-                                    strDobbs = Int(strDobb) / Int(1024)
+                                    strDobbs = Int(strDobb) / 1024
                                     lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                     n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                     If strCancel = 1 Then
@@ -791,15 +791,15 @@ NotSystem:
                                                 lblFiles.Text = "Total Files: " & intNum
                                                 finfo = My.Computer.FileSystem.GetFileInfo(File3)
                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                strBytes = Int(strBytes) + Int(finfo.Length)
-                                                strDob = Int(strBytes) / Int(1024)
-                                                strDob = Int(strDob) / Int(1024)
+                                                strBytes = Int(strBytes) + finfo.Length
+                                                strDob = Int(strBytes) / 1024
+                                                strDob = Int(strDob) / 1024
                                                 strDobb = Split(strDob, ".")(0)
                                                 strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                 If strDoob = "" Then
                                                     strDoob = 0
                                                 End If
-                                                strDobbs = Int(strDobb) / Int(1024)
+                                                strDobbs = Int(strDobb) / 1024
                                                 lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                 n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                 If strCancel = 1 Then
@@ -872,15 +872,15 @@ NotSystem:
                                                             lblFiles.Text = "Total Files: " & intNum
                                                             finfo = My.Computer.FileSystem.GetFileInfo(File4)
                                                             LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                            strBytes = Int(strBytes) + Int(finfo.Length)
-                                                            strDob = Int(strBytes) / Int(1024)
-                                                            strDob = Int(strDob) / Int(1024)
+                                                            strBytes = Int(strBytes) + finfo.Length
+                                                            strDob = Int(strBytes) / 1024
+                                                            strDob = Int(strDob) / 1024
                                                             strDobb = Split(strDob, ".")(0)
                                                             strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                             If strDoob = "" Then
                                                                 strDoob = 0
                                                             End If
-                                                            strDobbs = Int(strDobb) / Int(1024)
+                                                            strDobbs = Int(strDobb) / 1024
                                                             lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                             n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                             If strCancel = 1 Then
@@ -928,15 +928,15 @@ NotSystem:
                                                         lblFiles.Text = "Total Files: " & intNum
                                                         finfo = My.Computer.FileSystem.GetFileInfo(File2)
                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                        strBytes = Int(strBytes) + Int(finfo.Length)
-                                                        strDob = Int(strBytes) / Int(1024)
-                                                        strDob = Int(strDob) / Int(1024)
+                                                        strBytes = Int(strBytes) + finfo.Length
+                                                        strDob = Int(strBytes) / 1024
+                                                        strDob = Int(strDob) / 1024
                                                         strDobb = Split(strDob, ".")(0)
                                                         strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                         If strDoob = "" Then
                                                             strDoob = 0
                                                         End If
-                                                        strDobbs = Int(strDobb) / Int(1024)
+                                                        strDobbs = Int(strDobb) / 1024
                                                         lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                         n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                         If strCancel = 1 Then
@@ -1007,15 +1007,15 @@ NotSystem:
                                                                     lblFiles.Text = "Total Files: " & intNum
                                                                     finfo = My.Computer.FileSystem.GetFileInfo(File8)
                                                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                                    strBytes = Int(strBytes) + Int(finfo.Length)
-                                                                    strDob = Int(strBytes) / Int(1024)
-                                                                    strDob = Int(strDob) / Int(1024)
+                                                                    strBytes = Int(strBytes) + finfo.Length
+                                                                    strDob = Int(strBytes) / 1024
+                                                                    strDob = Int(strDob) / 1024
                                                                     strDobb = Split(strDob, ".")(0)
                                                                     strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                                     If strDoob = "" Then
                                                                         strDoob = 0
                                                                     End If
-                                                                    strDobbs = Int(strDobb) / Int(1024)
+                                                                    strDobbs = Int(strDobb) / 1024
                                                                     lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                                     n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                     If strCancel = 1 Then
@@ -1066,15 +1066,15 @@ NotSystem:
                                                             lblFiles.Text = "Total Files: " & intNum
                                                             finfo = My.Computer.FileSystem.GetFileInfo(File8)
                                                             LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                                            strBytes = Int(strBytes) + Int(finfo.Length)
-                                                            strDob = Int(strBytes) / Int(1024)
-                                                            strDob = Int(strDob) / Int(1024)
+                                                            strBytes = Int(strBytes) + finfo.Length
+                                                            strDob = Int(strBytes) / 1024
+                                                            strDob = Int(strDob) / 1024
                                                             strDobb = Split(strDob, ".")(0)
                                                             strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                             If strDoob = "" Then
                                                                 strDoob = 0
                                                             End If
-                                                            strDobbs = Int(strDobb) / Int(1024)
+                                                            strDobbs = Int(strDobb) / 1024
                                                             lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                                             n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                             If strCancel = 1 Then
@@ -1156,15 +1156,15 @@ NotQuick:
                                     lblFiles.Text = "Total Files: " & intNum
                                     finfo = My.Computer.FileSystem.GetFileInfo(myproc2.Modules(intPERS).FileName)
                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
-                                    strBytes = Int(strBytes) + Int(finfo.Length)
-                                    strDob = Int(strBytes) / Int(1024)
-                                    strDob = Int(strDob) / Int(1024)
+                                    strBytes = Int(strBytes) + finfo.Length
+                                    strDob = Int(strBytes) / 1024
+                                    strDob = Int(strDob) / 1024
                                     strDobb = Split(strDob, ".")(0)
                                     strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                     If strDoob = "" Then
                                         strDoob = 0
                                     End If
-                                    strDobbs = Int(strDobb) / Int(1024)
+                                    strDobbs = Int(strDobb) / 1024
                                     lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                 End If
                             End If
@@ -1203,15 +1203,15 @@ NotQuick:
                                 finfo = My.Computer.FileSystem.GetFileInfo(strTimezz)
                                 ' The size of the copy is re-read from disk and subtracted, so
                                 ' strBytes matches what is left in LstFiles.
-                                strBytes = Int(strBytes) - Int(finfo.Length)
-                                strDob = Int(strBytes) / Int(1024)
-                                strDob = Int(strDob) / Int(1024)
+                                strBytes = Int(strBytes) - finfo.Length
+                                strDob = Int(strBytes) / 1024
+                                strDob = Int(strDob) / 1024
                                 strDobb = Split(strDob, ".")(0)
                                 strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
                                 If strDoob = "" Then
                                     strDoob = 0
                                 End If
-                                strDobbs = Int(strDobb) / Int(1024)
+                                strDobbs = Int(strDobb) / 1024
                                 lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
                                 LstFiles.Items(strSize).Remove()
                                 ' Stepping back one cancels the increment below, so the item that
@@ -1267,7 +1267,7 @@ NotFile:
                     ' times, because the last file is also paired with itself once. The cap before
                     ' each increment keeps Value at Maximum, and the Completed text shows strCS -
                     ' 1, so it ends at 12 of 12.
-                    pBar1.Maximum = Math.Min(Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count), Integer.MaxValue)
+                    pBar1.Maximum = Math.Min(CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count, Integer.MaxValue)
                     n1.Text = "Scan in progress..."
                     Do Until pl = "A"
                         fileA = LstFiles.Items(intFileA).Text
@@ -1315,8 +1315,7 @@ NotFile:
                         strFizeA = finfoa.Length
                         Dim finfoo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filerr)
                         strFizeB = finfoo.Length
-                        strProgressOf = Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count)
-                        strProgressOf = Int(strProgressOf)
+                        strProgressOf = CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count
                         ' Sample size in bytes: 1000 for optM, 10000 for optH, and the whole file
                         ' for optC. In the sampled modes, two files at least that long that share
                         ' their first intRead1 bytes count as a match, whatever their total
@@ -1403,7 +1402,7 @@ NotFile:
                         If pBar1.Value < pBar1.Maximum Then
                             pBar1.Value = pBar1.Value + 1
                         End If
-                        strProgressOf = Int(CLng(LstFiles.Items.Count)) * Int(LstFiles.Items.Count) - Int(LstFiles.Items.Count)
+                        strProgressOf = CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count
                         strProgressOfs = Format(Int(strProgressOf), "###,###,###,###,###,###,###,###,###,###,###,###")
                         strProgress1 = strCS - 1
                         strProgress2 = Format(Int(strProgress1), "###,###,###,###,###,###,###,###,###,###,###,###")
@@ -1527,7 +1526,7 @@ NotFile:
                     chkALL.Visible = True
                     LstFound.Visible = True
                     LstFiles.Visible = False
-                    strResults = Format(Int(LstFound.Items.Count), "###,###,###,###,###,###,###,###,###,###,###,###")
+                    strResults = Format(LstFound.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
                     ' Zero formats to an empty string with this pattern, so it is replaced by 0
                     ' for the messages below.
                     If strResults = "" Then
