@@ -15,29 +15,29 @@ Partial Public Class TranscriptiScan
     ''' </summary>
     Private Sub tmrSchedule_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrSchedule.Tick
         Dim ignore As String, Path As String
-        Dim intRead1 As Integer, pa8 As Integer
-        Dim fileA, strFileb, f22, f23 As String
+        Dim intRead1 As Integer, intOther As Integer
+        Dim fileA, strKeyA, strNameA, strFolderA As String
         Dim folders As Object
         Dim finfo As System.IO.FileInfo
         Dim iv As Integer
-        ' Several counters here are String or Object, such as strCS, intNum and strProgress.
+        ' Several counters here are String or Object, such as strCS, strFileCount and strProgress.
         ' Arithmetic and comparisons on them rely on implicit conversion, so they must always hold
         ' numeric text.
-        Dim pl2, strProgress, intRead2, strProgressOf, strProgress1, strFizeA, pl, strCS, strProgressOfs, strProgress2, intNum, pl4, strResults, strDoob, strDobbs As String
+        Dim strKeyAReady, strProgress, intRead2, strProgressOf, strProgress1, strSizeA, strPairsDone, strCS, strProgressOfs, strProgress2, strFileCount, pl4, strResults, strMBText, strGB As String
         Dim strCSC As Integer
-        Dim strB, strDob, strFolder, ts1, strDobb, strFizeB, filerr, pBh As String
+        Dim strB, strMB, strFolder, strSizeText, strWholeMB, strSizeB, fileB, strKeyB As String
         Dim stkFolder As New Collections.Generic.Stack(Of String)
         Dim intFileA, intFileB As Integer
-        Dim ff22, ff23 As String
+        Dim strNameB, strFolderB As String
         Dim strCount, strCounter, strVa As Integer
         Dim strV, strTime, strTimez, strTimezz As Object
         Dim strSize As Integer
         Dim intPERS As Integer
-        Dim kl As Integer
-        Dim kl1, kl1i, kl2, kl2i, pl3, kl3, cc23 As Object
-        Dim cc33 As Integer
-        Dim ccrr1, ccrr2 As String
-        Dim cc34 As Integer
+        Dim intEntry As Integer
+        Dim strFirst, strOtherSecond, strSecond, strOtherFirst, strThinDone, strOthersDone, strFoundText As Object
+        Dim intFound As Integer
+        Dim strFoundName, strFoundFolder As String
+        Dim intProcess As Integer
         ' Takes the AM/PM designator of TimeOfDay, in the English form the times in cmboTime use,
         ' whatever the system's time format.
         strAOP = " " & TimeOfDay.ToString("tt", Globalization.CultureInfo.InvariantCulture)
@@ -105,7 +105,7 @@ Partial Public Class TranscriptiScan
                 ' leaves strCancel at 1, and without this reset the next run would stop right
                 ' after its first listed file.
                 strCancel = 0
-                intNum = 0
+                strFileCount = 0
                 strS = 0
                 strM = 0
                 strH = 0
@@ -216,13 +216,13 @@ Partial Public Class TranscriptiScan
                                             If IsFileInUse(File) = False Then
                                                 LstFiles.Items.Add(File)
                                                 ' The "#" pattern only adds group separators, so
-                                                ' 1234 becomes "1,234". intNum is a String and keeps
+                                                ' 1234 becomes "1,234". strFileCount is a String and keeps
                                                 ' the formatted text.
-                                                intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                lblFiles.Text = "Total Files: " & intNum
+                                                strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                lblFiles.Text = "Total Files: " & strFileCount
                                                 finfo = My.Computer.FileSystem.GetFileInfo(File)
                                                 ' Subitem 1 holds the size as "<bytes> B". The
-                                                ' comparison stage reads it back into ts1 when it
+                                                ' comparison stage reads it back into strSizeText when it
                                                 ' reinserts an item.
                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                 strBytes = Int(strBytes) + finfo.Length
@@ -231,21 +231,21 @@ Partial Public Class TranscriptiScan
                                                 ' Int gives 4882; 4882 / 1024 = 4.767...; Split on
                                                 ' "." keeps "4". The GB figure divides that whole MB
                                                 ' value again, so 4 MB shows as 0 GB.
-                                                strDob = Int(strBytes) / 1024
-                                                strDob = Int(strDob) / 1024
-                                                strDobb = Split(strDob, ".")(0)
-                                                strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                strMB = Int(strBytes) / 1024
+                                                strMB = Int(strMB) / 1024
+                                                strWholeMB = Split(strMB, ".")(0)
+                                                strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
                                                 ' A pattern made only of "#" prints nothing for
                                                 ' zero, so without this a total under 1 MB would
                                                 ' leave the label blank.
-                                                If strDoob = "" Then
-                                                    strDoob = 0
+                                                If strMBText = "" Then
+                                                    strMBText = 0
                                                 End If
-                                                strDobbs = Int(strDobb) / 1024
-                                                lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
+                                                strGB = Int(strWholeMB) / 1024
+                                                lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
                                                 ' Split on ":" takes the text after "Total Size:",
                                                 ' which holds no other colon.
-                                                n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                 ' Leaving here skips both closing blocks under
                                                 ' NotFile, so the option controls stay disabled and
                                                 ' tmrSchedule stays off after the return. The same
@@ -319,21 +319,21 @@ Partial Public Class TranscriptiScan
                                                     End If
                                                     If Not ignore = "A" AndAlso IsFileInUse(File4) = False Then
                                                         LstFiles.Items.Add(File4)
-                                                        intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                        lblFiles.Text = "Total Files: " & intNum
+                                                        strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                        lblFiles.Text = "Total Files: " & strFileCount
                                                         finfo = My.Computer.FileSystem.GetFileInfo(File4)
                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                         strBytes = Int(strBytes) + finfo.Length
-                                                        strDob = Int(strBytes) / 1024
-                                                        strDob = Int(strDob) / 1024
-                                                        strDobb = Split(strDob, ".")(0)
-                                                        strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                        If strDoob = "" Then
-                                                            strDoob = 0
+                                                        strMB = Int(strBytes) / 1024
+                                                        strMB = Int(strMB) / 1024
+                                                        strWholeMB = Split(strMB, ".")(0)
+                                                        strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                        If strMBText = "" Then
+                                                            strMBText = 0
                                                         End If
-                                                        strDobbs = Int(strDobb) / 1024
-                                                        lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                        n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                        strGB = Int(strWholeMB) / 1024
+                                                        lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                        n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                         If strCancel = 1 Then
                                                             Exit Sub
                                                         End If
@@ -400,21 +400,21 @@ Partial Public Class TranscriptiScan
                                                             If Not ignore = "A" Then
                                                                 If IsFileInUse(File3) = False Then
                                                                     LstFiles.Items.Add(File3)
-                                                                    intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                    lblFiles.Text = "Total Files: " & intNum
+                                                                    strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                    lblFiles.Text = "Total Files: " & strFileCount
                                                                     finfo = My.Computer.FileSystem.GetFileInfo(File3)
                                                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                                     strBytes = Int(strBytes) + finfo.Length
-                                                                    strDob = Int(strBytes) / 1024
-                                                                    strDob = Int(strDob) / 1024
-                                                                    strDobb = Split(strDob, ".")(0)
-                                                                    strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                    If strDoob = "" Then
-                                                                        strDoob = 0
+                                                                    strMB = Int(strBytes) / 1024
+                                                                    strMB = Int(strMB) / 1024
+                                                                    strWholeMB = Split(strMB, ".")(0)
+                                                                    strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                    If strMBText = "" Then
+                                                                        strMBText = 0
                                                                     End If
-                                                                    strDobbs = Int(strDobb) / 1024
-                                                                    lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                                    n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                                    strGB = Int(strWholeMB) / 1024
+                                                                    lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                                    n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                     If strCancel = 1 Then
                                                                         Exit Sub
                                                                     End If
@@ -460,21 +460,21 @@ Partial Public Class TranscriptiScan
                                                         If Not ignore = "A" Then
                                                             If IsFileInUse(File5) = False Then
                                                                 LstFiles.Items.Add(File5)
-                                                                intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                lblFiles.Text = "Total Files: " & intNum
+                                                                strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                lblFiles.Text = "Total Files: " & strFileCount
                                                                 finfo = My.Computer.FileSystem.GetFileInfo(File5)
                                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                                 strBytes = Int(strBytes) + finfo.Length
-                                                                strDob = Int(strBytes) / 1024
-                                                                strDob = Int(strDob) / 1024
-                                                                strDobb = Split(strDob, ".")(0)
-                                                                strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                If strDoob = "" Then
-                                                                    strDoob = 0
+                                                                strMB = Int(strBytes) / 1024
+                                                                strMB = Int(strMB) / 1024
+                                                                strWholeMB = Split(strMB, ".")(0)
+                                                                strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                If strMBText = "" Then
+                                                                    strMBText = 0
                                                                 End If
-                                                                strDobbs = Int(strDobb) / 1024
-                                                                lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                                n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                                strGB = Int(strWholeMB) / 1024
+                                                                lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                                n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                 If strCancel = 1 Then
                                                                     Exit Sub
                                                                 End If
@@ -540,21 +540,21 @@ Partial Public Class TranscriptiScan
                                                                         If Not ignore = "A" Then
                                                                             If IsFileInUse(File7) = False Then
                                                                                 LstFiles.Items.Add(File7)
-                                                                                intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                                lblFiles.Text = "Total Files: " & intNum
+                                                                                strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                                lblFiles.Text = "Total Files: " & strFileCount
                                                                                 finfo = My.Computer.FileSystem.GetFileInfo(File7)
                                                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                                                 strBytes = Int(strBytes) + finfo.Length
-                                                                                strDob = Int(strBytes) / 1024
-                                                                                strDob = Int(strDob) / 1024
-                                                                                strDobb = Split(strDob, ".")(0)
-                                                                                strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                                If strDoob = "" Then
-                                                                                    strDoob = 0
+                                                                                strMB = Int(strBytes) / 1024
+                                                                                strMB = Int(strMB) / 1024
+                                                                                strWholeMB = Split(strMB, ".")(0)
+                                                                                strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                                If strMBText = "" Then
+                                                                                    strMBText = 0
                                                                                 End If
-                                                                                strDobbs = Int(strDobb) / 1024
-                                                                                lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                                                n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                                                strGB = Int(strWholeMB) / 1024
+                                                                                lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                                                n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                                 If strCancel = 1 Then
                                                                                     Exit Sub
                                                                                 End If
@@ -597,21 +597,21 @@ Partial Public Class TranscriptiScan
                                                                 If Not ignore = "A" Then
                                                                     If IsFileInUse(File7) = False Then
                                                                         LstFiles.Items.Add(File7)
-                                                                        intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                        lblFiles.Text = "Total Files: " & intNum
+                                                                        strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                        lblFiles.Text = "Total Files: " & strFileCount
                                                                         finfo = My.Computer.FileSystem.GetFileInfo(File7)
                                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                                         strBytes = Int(strBytes) + finfo.Length
-                                                                        strDob = Int(strBytes) / 1024
-                                                                        strDob = Int(strDob) / 1024
-                                                                        strDobb = Split(strDob, ".")(0)
-                                                                        strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                        If strDoob = "" Then
-                                                                            strDoob = 0
+                                                                        strMB = Int(strBytes) / 1024
+                                                                        strMB = Int(strMB) / 1024
+                                                                        strWholeMB = Split(strMB, ".")(0)
+                                                                        strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                        If strMBText = "" Then
+                                                                            strMBText = 0
                                                                         End If
-                                                                        strDobbs = Int(strDobb) / 1024
-                                                                        lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                                        n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                                        strGB = Int(strWholeMB) / 1024
+                                                                        lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                                        n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                         If strCancel = 1 Then
                                                                             Exit Sub
                                                                         End If
@@ -708,21 +708,21 @@ NotSystem:
                             If Not ignore = "A" Then
                                 If Not IsFileInUse(File3) Then
                                     LstFiles.Items.Add(File3)
-                                    intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                    lblFiles.Text = "Total Files: " & intNum
+                                    strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                    lblFiles.Text = "Total Files: " & strFileCount
                                     finfo = My.Computer.FileSystem.GetFileInfo(File3)
                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                     strBytes = Int(strBytes) + finfo.Length
-                                    strDob = Int(strBytes) / 1024
-                                    strDob = Int(strDob) / 1024
-                                    strDobb = Split(strDob, ".")(0)
-                                    strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                    If strDoob = "" Then
-                                        strDoob = 0
+                                    strMB = Int(strBytes) / 1024
+                                    strMB = Int(strMB) / 1024
+                                    strWholeMB = Split(strMB, ".")(0)
+                                    strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                    If strMBText = "" Then
+                                        strMBText = 0
                                     End If
-                                    strDobbs = Int(strDobb) / 1024
-                                    lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                    n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                    strGB = Int(strWholeMB) / 1024
+                                    lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                    n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                     If strCancel = 1 Then
                                         Exit Sub
                                     End If
@@ -787,21 +787,21 @@ NotSystem:
                                         If Not ignore = "A" Then
                                             If Not IsFileInUse(File3) Then
                                                 LstFiles.Items.Add(File3)
-                                                intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                lblFiles.Text = "Total Files: " & intNum
+                                                strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                lblFiles.Text = "Total Files: " & strFileCount
                                                 finfo = My.Computer.FileSystem.GetFileInfo(File3)
                                                 LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                 strBytes = Int(strBytes) + finfo.Length
-                                                strDob = Int(strBytes) / 1024
-                                                strDob = Int(strDob) / 1024
-                                                strDobb = Split(strDob, ".")(0)
-                                                strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                If strDoob = "" Then
-                                                    strDoob = 0
+                                                strMB = Int(strBytes) / 1024
+                                                strMB = Int(strMB) / 1024
+                                                strWholeMB = Split(strMB, ".")(0)
+                                                strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                If strMBText = "" Then
+                                                    strMBText = 0
                                                 End If
-                                                strDobbs = Int(strDobb) / 1024
-                                                lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                strGB = Int(strWholeMB) / 1024
+                                                lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                 If strCancel = 1 Then
                                                     Exit Sub
                                                 End If
@@ -868,21 +868,21 @@ NotSystem:
                                                     If Not ignore = "A" Then
                                                         If Not IsFileInUse(File4) Then
                                                             LstFiles.Items.Add(File4)
-                                                            intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                            lblFiles.Text = "Total Files: " & intNum
+                                                            strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                            lblFiles.Text = "Total Files: " & strFileCount
                                                             finfo = My.Computer.FileSystem.GetFileInfo(File4)
                                                             LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                             strBytes = Int(strBytes) + finfo.Length
-                                                            strDob = Int(strBytes) / 1024
-                                                            strDob = Int(strDob) / 1024
-                                                            strDobb = Split(strDob, ".")(0)
-                                                            strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                            If strDoob = "" Then
-                                                                strDoob = 0
+                                                            strMB = Int(strBytes) / 1024
+                                                            strMB = Int(strMB) / 1024
+                                                            strWholeMB = Split(strMB, ".")(0)
+                                                            strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                            If strMBText = "" Then
+                                                                strMBText = 0
                                                             End If
-                                                            strDobbs = Int(strDobb) / 1024
-                                                            lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                            n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                            strGB = Int(strWholeMB) / 1024
+                                                            lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                            n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                             If strCancel = 1 Then
                                                                 Exit Sub
                                                             End If
@@ -924,21 +924,21 @@ NotSystem:
                                                 If Not ignore = "A" Then
                                                     If IsFileInUse(File2) = False Then
                                                         LstFiles.Items.Add(File2)
-                                                        intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                        lblFiles.Text = "Total Files: " & intNum
+                                                        strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                        lblFiles.Text = "Total Files: " & strFileCount
                                                         finfo = My.Computer.FileSystem.GetFileInfo(File2)
                                                         LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                         strBytes = Int(strBytes) + finfo.Length
-                                                        strDob = Int(strBytes) / 1024
-                                                        strDob = Int(strDob) / 1024
-                                                        strDobb = Split(strDob, ".")(0)
-                                                        strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                        If strDoob = "" Then
-                                                            strDoob = 0
+                                                        strMB = Int(strBytes) / 1024
+                                                        strMB = Int(strMB) / 1024
+                                                        strWholeMB = Split(strMB, ".")(0)
+                                                        strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                        If strMBText = "" Then
+                                                            strMBText = 0
                                                         End If
-                                                        strDobbs = Int(strDobb) / 1024
-                                                        lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                        n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                        strGB = Int(strWholeMB) / 1024
+                                                        lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                        n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                         If strCancel = 1 Then
                                                             Exit Sub
                                                         End If
@@ -1003,21 +1003,21 @@ NotSystem:
                                                             If Not ignore = "A" Then
                                                                 If IsFileInUse(File8) = False Then
                                                                     LstFiles.Items.Add(File8)
-                                                                    intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                    lblFiles.Text = "Total Files: " & intNum
+                                                                    strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                    lblFiles.Text = "Total Files: " & strFileCount
                                                                     finfo = My.Computer.FileSystem.GetFileInfo(File8)
                                                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                                     strBytes = Int(strBytes) + finfo.Length
-                                                                    strDob = Int(strBytes) / 1024
-                                                                    strDob = Int(strDob) / 1024
-                                                                    strDobb = Split(strDob, ".")(0)
-                                                                    strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                                    If strDoob = "" Then
-                                                                        strDoob = 0
+                                                                    strMB = Int(strBytes) / 1024
+                                                                    strMB = Int(strMB) / 1024
+                                                                    strWholeMB = Split(strMB, ".")(0)
+                                                                    strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                                    If strMBText = "" Then
+                                                                        strMBText = 0
                                                                     End If
-                                                                    strDobbs = Int(strDobb) / 1024
-                                                                    lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                                    n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                                    strGB = Int(strWholeMB) / 1024
+                                                                    lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                                    n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                                     If strCancel = 1 Then
                                                                         Exit Sub
                                                                     End If
@@ -1062,21 +1062,21 @@ NotSystem:
                                                     If Not ignore = "A" Then
                                                         If IsFileInUse(File8) = False Then
                                                             LstFiles.Items.Add(File8)
-                                                            intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                            lblFiles.Text = "Total Files: " & intNum
+                                                            strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                            lblFiles.Text = "Total Files: " & strFileCount
                                                             finfo = My.Computer.FileSystem.GetFileInfo(File8)
                                                             LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                                             strBytes = Int(strBytes) + finfo.Length
-                                                            strDob = Int(strBytes) / 1024
-                                                            strDob = Int(strDob) / 1024
-                                                            strDobb = Split(strDob, ".")(0)
-                                                            strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                                            If strDoob = "" Then
-                                                                strDoob = 0
+                                                            strMB = Int(strBytes) / 1024
+                                                            strMB = Int(strMB) / 1024
+                                                            strWholeMB = Split(strMB, ".")(0)
+                                                            strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                                            If strMBText = "" Then
+                                                                strMBText = 0
                                                             End If
-                                                            strDobbs = Int(strDobb) / 1024
-                                                            lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
-                                                            n1.Text = "Building..." & vbNewLine & "Files: " & intNum & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
+                                                            strGB = Int(strWholeMB) / 1024
+                                                            lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
+                                                            n1.Text = "Building..." & vbNewLine & "Files: " & strFileCount & vbNewLine & "Size:" & Split(lblSize.Text, ":")(1)
                                                             If strCancel = 1 Then
                                                                 Exit Sub
                                                             End If
@@ -1152,20 +1152,20 @@ NotQuick:
                                 End If
                                 If Not ignore = "A" Then
                                     LstFiles.Items.Add(myproc2.Modules(intPERS).FileName)
-                                    intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                    lblFiles.Text = "Total Files: " & intNum
+                                    strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                    lblFiles.Text = "Total Files: " & strFileCount
                                     finfo = My.Computer.FileSystem.GetFileInfo(myproc2.Modules(intPERS).FileName)
                                     LstFiles.Items(LstFiles.Items.Count - 1).SubItems.Add(finfo.Length & " B")
                                     strBytes = Int(strBytes) + finfo.Length
-                                    strDob = Int(strBytes) / 1024
-                                    strDob = Int(strDob) / 1024
-                                    strDobb = Split(strDob, ".")(0)
-                                    strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                    If strDoob = "" Then
-                                        strDoob = 0
+                                    strMB = Int(strBytes) / 1024
+                                    strMB = Int(strMB) / 1024
+                                    strWholeMB = Split(strMB, ".")(0)
+                                    strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                    If strMBText = "" Then
+                                        strMBText = 0
                                     End If
-                                    strDobbs = Int(strDobb) / 1024
-                                    lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
+                                    strGB = Int(strWholeMB) / 1024
+                                    lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
                                 End If
                             End If
                             If strCancel = 1 Then
@@ -1198,21 +1198,21 @@ NotQuick:
                         ' Skips comparing the entry with itself.
                         If Not strVa = strSize Then
                             If LCase(strTimezz) = LCase(strTimez) Then
-                                intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                                lblFiles.Text = "Total Files: " & intNum
+                                strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                                lblFiles.Text = "Total Files: " & strFileCount
                                 finfo = My.Computer.FileSystem.GetFileInfo(strTimezz)
                                 ' The size of the copy is re-read from disk and subtracted, so
                                 ' strBytes matches what is left in LstFiles.
                                 strBytes = Int(strBytes) - finfo.Length
-                                strDob = Int(strBytes) / 1024
-                                strDob = Int(strDob) / 1024
-                                strDobb = Split(strDob, ".")(0)
-                                strDoob = Format(Int(strDobb), "###,###,###,###,###,###,###,###,###,###,###,###")
-                                If strDoob = "" Then
-                                    strDoob = 0
+                                strMB = Int(strBytes) / 1024
+                                strMB = Int(strMB) / 1024
+                                strWholeMB = Split(strMB, ".")(0)
+                                strMBText = Format(Int(strWholeMB), "###,###,###,###,###,###,###,###,###,###,###,###")
+                                If strMBText = "" Then
+                                    strMBText = 0
                                 End If
-                                strDobbs = Int(strDobb) / 1024
-                                lblSize.Text = "Total Size: " & strDoob & " MB (" & Split(strDobbs, ".")(0) & " GB)"
+                                strGB = Int(strWholeMB) / 1024
+                                lblSize.Text = "Total Size: " & strMBText & " MB (" & Split(strGB, ".")(0) & " GB)"
                                 LstFiles.Items(strSize).Remove()
                                 ' Stepping back one cancels the increment below, so the item that
                                 ' slid into the removed slot is checked too.
@@ -1230,8 +1230,8 @@ NotQuick:
                         End If
                         Application.DoEvents()
                     Loop
-                    intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                    lblFiles.Text = "Total Files: " & intNum
+                    strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                    lblFiles.Text = "Total Files: " & strFileCount
                     strVa = strVa + 1
                     ' Count shrinks as copies are removed, so the end test reads it fresh on each
                     ' pass.
@@ -1253,15 +1253,15 @@ NotFile:
                     strCS = 0
                     intFileA = 0
                     intFileB = 0
-                    pBh = ""
-                    strFileb = ""
-                    pl = "B"
+                    strKeyB = ""
+                    strKeyA = ""
+                    strPairsDone = "B"
                     pBar1.Value = 0
                     strCSC = 0
-                    pl2 = "B"
-                    pl = "B"
-                    intNum = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
-                    lblFiles.Text = "Total Files: " & intNum
+                    strKeyAReady = "B"
+                    strPairsDone = "B"
+                    strFileCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
+                    lblFiles.Text = "Total Files: " & strFileCount
                     ' Maximum is the number of ordered pairs without self-pairs, n*n - n; for
                     ' example, 4 files give 12. With distinct paths the loop below runs n*(n-1)+1
                     ' times, because the last file is also paired with itself once. The cap before
@@ -1269,52 +1269,52 @@ NotFile:
                     ' 1, so it ends at 12 of 12.
                     pBar1.Maximum = Math.Min(CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count, Integer.MaxValue)
                     n1.Text = "Scan in progress..."
-                    Do Until pl = "A"
+                    Do Until strPairsDone = "A"
                         fileA = LstFiles.Items(intFileA).Text
-                        filerr = LstFiles.Items(intFileB).Text
+                        fileB = LstFiles.Items(intFileB).Text
                         ' When A and B name the same path, B moves one step on so a file is not
                         ' compared with itself. If B is already the last item it stays put; with
                         ' distinct paths that happens only when A is also the last item. That
-                        ' self-pair is compared, and the fileA = filerr test below keeps it out of
+                        ' self-pair is compared, and the fileA = fileB test below keeps it out of
                         ' the results.
                         If LstFiles.Items(intFileA).Text = LstFiles.Items(intFileB).Text Then
                             If Not intFileB = LstFiles.Items.Count - 1 Then
                                 intFileB = intFileB + 1
                                 fileA = LstFiles.Items(intFileA).Text
-                                filerr = LstFiles.Items(intFileB).Text
+                                fileB = LstFiles.Items(intFileB).Text
                                 If intFileB = LstFiles.Items.Count Then
-                                    pl2 = "B"
+                                    strKeyAReady = "B"
                                     intFileB = 0
                                     intFileA = intFileA + 1
                                     If intFileA = LstFiles.Items.Count Then
-                                        pl = "A"
+                                        strPairsDone = "A"
                                         intFileA = 0
                                     End If
                                 End If
                             End If
                         End If
-                        f22 = fileA
-                        ' f22 and ff22 are cut down to short names for the status line only. The
-                        ' comparison uses fileA and filerr in full.
-                        f23 = Replace(f22, "C:\", "")
-                        f22 = f23
-                        Do While InStr(f22, "\")
-                            f23 = Split(f22, "\")(0)
-                            f22 = Replace(f22, f23 & "\", "", 1, 1)
+                        strNameA = fileA
+                        ' strNameA and strNameB are cut down to short names for the status line only. The
+                        ' comparison uses fileA and fileB in full.
+                        strFolderA = Replace(strNameA, "C:\", "")
+                        strNameA = strFolderA
+                        Do While InStr(strNameA, "\")
+                            strFolderA = Split(strNameA, "\")(0)
+                            strNameA = Replace(strNameA, strFolderA & "\", "", 1, 1)
                             Application.DoEvents()
                         Loop
-                        ff22 = filerr
-                        ff23 = Replace(ff22, "C:\", "")
-                        ff22 = ff23
-                        Do While InStr(ff22, "\")
-                            ff23 = Split(ff22, "\")(0)
-                            ff22 = Replace(ff22, ff23 & "\", "", 1, 1)
+                        strNameB = fileB
+                        strFolderB = Replace(strNameB, "C:\", "")
+                        strNameB = strFolderB
+                        Do While InStr(strNameB, "\")
+                            strFolderB = Split(strNameB, "\")(0)
+                            strNameB = Replace(strNameB, strFolderB & "\", "", 1, 1)
                             Application.DoEvents()
                         Loop
-                        Dim finfoa As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileA)
-                        strFizeA = finfoa.Length
-                        Dim finfoo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filerr)
-                        strFizeB = finfoo.Length
+                        Dim finfoA As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileA)
+                        strSizeA = finfoA.Length
+                        Dim finfoB As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileB)
+                        strSizeB = finfoB.Length
                         strProgressOf = CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count
                         ' Sample size in bytes: 1000 for optM, 10000 for optH, and the whole file
                         ' for optC. In the sampled modes, two files at least that long that share
@@ -1327,18 +1327,18 @@ NotFile:
                             intRead1 = 10000
                         End If
                         If optC.Checked = True Then
-                            intRead1 = finfoa.Length
+                            intRead1 = finfoA.Length
                         End If
                         strProgress = 0
-                        ' strFileb is kept for later B files only when the read below stops at the
-                        ' limit and sets pl2 to "A". A file no longer than intRead1 never sets
-                        ' pl2, so it is read again for every pair. With optC that applies to every
-                        ' file, because the limit equals the file's own length. pl2 goes back to
+                        ' strKeyA is kept for later B files only when the read below stops at the
+                        ' limit and sets strKeyAReady to "A". A file no longer than intRead1 never sets
+                        ' strKeyAReady, so it is read again for every pair. With optC that applies to every
+                        ' file, because the limit equals the file's own length. strKeyAReady goes back to
                         ' "B" whenever intFileA moves on.
-                        If Not pl2 = "A" Then
-                            strFileb = ""
+                        If Not strKeyAReady = "A" Then
+                            strKeyA = ""
                             ' ReadAllBytes loads the whole file into memory in every mode.
-                            ' intRead1 only limits how many of its bytes go into strFileb.
+                            ' intRead1 only limits how many of its bytes go into strKeyA.
                             Dim MyFileA As Byte() = My.Computer.FileSystem.ReadAllBytes(fileA)
                             ' Each byte is appended as its decimal text in three digits, so
                             ' bytes 7, 200, 13 become "007200013". The B side below is built the same
@@ -1346,13 +1346,13 @@ NotFile:
                             For Each Byte_ As Byte In MyFileA
                                 Dim StrCode As String = Format(Byte_, "000")
                                 If strProgress < intRead1 Then
-                                    strFileb = strFileb & StrCode
+                                    strKeyA = strKeyA & StrCode
                                     strProgress = strProgress + 1
                                     If strCancel = 1 Then
                                         Exit Sub
                                     End If
                                 Else
-                                    pl2 = "A"
+                                    strKeyAReady = "A"
                                     Exit For
                                 End If
                                 ' DoEvents runs once per byte added to the comparison text, and
@@ -1360,7 +1360,7 @@ NotFile:
                                 Application.DoEvents()
                             Next
                         End If
-                        pBh = "" 'buffer vars
+                        strKeyB = "" 'buffer vars
                         intRead2 = 0
                         ' The limit is set again for file B because optC uses each file's own
                         ' length.
@@ -1371,24 +1371,24 @@ NotFile:
                             intRead1 = 10000
                         End If
                         If optC.Checked = True Then
-                            intRead1 = finfoo.Length
+                            intRead1 = finfoB.Length
                         End If
                         ' Names longer than 14 characters are cut to their first 7 plus "...", so
                         ' "installation.log" shows as "install...".
-                        If Len(f22) > 14 Then
-                            f22 = Strings.Left(f22, 7) & "..."
+                        If Len(strNameA) > 14 Then
+                            strNameA = Strings.Left(strNameA, 7) & "..."
                         End If
-                        If Len(ff22) > 14 Then
-                            ff22 = Strings.Left(ff22, 7) & "..."
+                        If Len(strNameB) > 14 Then
+                            strNameB = Strings.Left(strNameB, 7) & "..."
                         End If
-                        lblStatus.Text = "Stage B: Comparing " & f22 & " -> " & ff22
-                        Dim MyFile As Byte() = My.Computer.FileSystem.ReadAllBytes(filerr)
+                        lblStatus.Text = "Stage B: Comparing " & strNameA & " -> " & strNameB
+                        Dim MyFile As Byte() = My.Computer.FileSystem.ReadAllBytes(fileB)
                         For Each Byte_ As Byte In MyFile
                             Dim StrCode As String = Format(Byte_, "000")
                             ' The B side stops at the same count, so both strings cover at most
                             ' intRead1 bytes.
                             If intRead2 < intRead1 Then
-                                pBh = pBh & StrCode
+                                strKeyB = strKeyB & StrCode
                                 intRead2 = intRead2 + 1
                                 If strCancel = 1 Then
                                     Exit Sub
@@ -1410,41 +1410,41 @@ NotFile:
                             strProgress2 = 0
                         End If
                         lblProgress.Text = "Completed: " & strProgress2 & " of " & strProgressOfs & " combinations."
-                        If Not strFileb = "" Or pBh = "" Then
-                            If strFileb = pBh Then
+                        If Not strKeyA = "" Or strKeyB = "" Then
+                            If strKeyA = strKeyB Then
                                 ' Keeps a path from being listed as a match of itself, which the
                                 ' self-pair at the end of the loop would otherwise produce.
-                                If Not fileA = filerr Then
+                                If Not fileA = fileB Then
                                     ' Every ordered pair is tested, so two identical files are
                                     ' added twice, once as A,B and once as B,A. Stage C removes
                                     ' the mirrored entry.
                                     LstFound.Items.Add(fileA, 1)
-                                    LstFound.Items(LstFound.Items.Count - 1).SubItems.Add(filerr)
+                                    LstFound.Items(LstFound.Items.Count - 1).SubItems.Add(fileB)
                                     LstFound.Items(LstFound.Items.Count - 1).Checked = True
                                     ' Remove and Insert drop the subitems, so the size text is
-                                    ' saved in ts1 and added back. The item goes back in at the
+                                    ' saved in strSizeText and added back. The item goes back in at the
                                     ' same index with image 0.
-                                    ts1 = LstFiles.Items(intFileA).SubItems(1).Text
+                                    strSizeText = LstFiles.Items(intFileA).SubItems(1).Text
                                     LstFiles.Items(intFileA).Remove()
                                     LstFiles.Items.Insert(intFileA, fileA, 0)
-                                    LstFiles.Items(intFileA).SubItems.Add(ts1)
+                                    LstFiles.Items(intFileA).SubItems.Add(strSizeText)
                                     strCSC = strCSC + 1
                                 End If
                             End If
                         End If
                         intFileB = intFileB + 1
-                        ' End of the row for file A. B wraps to 0, pl2 returns to "B" so the next
+                        ' End of the row for file A. B wraps to 0, strKeyAReady returns to "B" so the next
                         ' A is read fresh, and the loop ends after the last A.
                         If intFileB = LstFiles.Items.Count Then
-                            ts1 = LstFiles.Items(intFileA).SubItems(1).Text
+                            strSizeText = LstFiles.Items(intFileA).SubItems(1).Text
                             LstFiles.Items(intFileA).Remove()
                             LstFiles.Items.Insert(intFileA, fileA, 0)
-                            LstFiles.Items(intFileA).SubItems.Add(ts1)
-                            pl2 = "B"
+                            LstFiles.Items(intFileA).SubItems.Add(strSizeText)
+                            strKeyAReady = "B"
                             intFileB = 0
                             intFileA = intFileA + 1
                             If intFileA = LstFiles.Items.Count Then
-                                pl = "A"
+                                strPairsDone = "A"
                                 intFileA = 0
                             End If
                         End If
@@ -1456,43 +1456,43 @@ NotFile:
                     lblStatus.Text = "Stage C: Parsing results..."
                     If LstFound.Items.Count = 0 Then
                     Else
-                        ' Stage C thins the list. For entry kl, any entry pa8 is removed if its
-                        ' second path equals kl's first path or its first path equals kl's second
+                        ' Stage C thins the list. For entry intEntry, any entry intOther is removed if its
+                        ' second path equals intEntry's first path or its first path equals intEntry's second
                         ' path. Example: three identical files A, B, C give six entries A>B, A>C,
                         ' B>A, B>C, C>A, C>B, and the pass leaves A>B and A>C.
-                        pl3 = "B"
-                        kl = 0
-                        Do Until pl3 = "A"
-                            ' kl1 and kl2 are read once per outer pass, before any removal in the
+                        strThinDone = "B"
+                        intEntry = 0
+                        Do Until strThinDone = "A"
+                            ' strFirst and strSecond are read once per outer pass, before any removal in the
                             ' inner loop shifts the indexes.
-                            kl1 = LCase(LstFound.Items(kl).Text)
-                            kl2 = LCase(LstFound.Items(kl).SubItems(1).Text)
-                            kl3 = "B"
-                            Do Until kl3 = "A"
-                                ' pa8 is a local Integer, so the first inner pass starts at 0.
+                            strFirst = LCase(LstFound.Items(intEntry).Text)
+                            strSecond = LCase(LstFound.Items(intEntry).SubItems(1).Text)
+                            strOthersDone = "B"
+                            Do Until strOthersDone = "A"
+                                ' intOther is a local Integer, so the first inner pass starts at 0.
                                 ' Each pass sets it back to 0 when it reaches the end of the list.
-                                kl1i = LCase(LstFound.Items(pa8).SubItems(1).Text)
-                                kl2i = LCase(LstFound.Items(pa8).Text)
-                                If kl1 = kl1i Or kl2 = kl2i Then
-                                    LstFound.Items(pa8).Remove()
-                                    If Not pa8 = 0 Then
-                                        pa8 = pa8 - 1
+                                strOtherSecond = LCase(LstFound.Items(intOther).SubItems(1).Text)
+                                strOtherFirst = LCase(LstFound.Items(intOther).Text)
+                                If strFirst = strOtherSecond Or strSecond = strOtherFirst Then
+                                    LstFound.Items(intOther).Remove()
+                                    If Not intOther = 0 Then
+                                        intOther = intOther - 1
                                     End If
-                                    If Not kl = 0 Then
-                                        kl = kl - 1
+                                    If Not intEntry = 0 Then
+                                        intEntry = intEntry - 1
                                     End If
                                 End If
-                                pa8 = pa8 + 1
-                                If pa8 >= LstFound.Items.Count Then
-                                    kl3 = "A"
-                                    pa8 = 0
+                                intOther = intOther + 1
+                                If intOther >= LstFound.Items.Count Then
+                                    strOthersDone = "A"
+                                    intOther = 0
                                 End If
                                 Application.DoEvents()
                             Loop
-                            kl = kl + 1
-                            If kl >= LstFound.Items.Count Then
-                                pl3 = "A"
-                                kl = 0
+                            intEntry = intEntry + 1
+                            If intEntry >= LstFound.Items.Count Then
+                                strThinDone = "A"
+                                intEntry = 0
                             End If
                             Application.DoEvents()
                         Loop
@@ -1500,22 +1500,22 @@ NotFile:
                         Else
                             ' Prefixes "*" to the first path of each result whose file name
                             ' matches an entry in LstProcess.
-                            For cc33 = 0 To LstFound.Items.Count - 1
-                                ' cc23 keeps the text from before the inner loop, so several
+                            For intFound = 0 To LstFound.Items.Count - 1
+                                ' strFoundText keeps the text from before the inner loop, so several
                                 ' matching LstProcess entries still give a single leading "*".
-                                cc23 = LstFound.Items(cc33).Text
-                                For cc34 = 0 To LstProcess.Items.Count - 1
-                                    ' Folder segments are stripped one at a time, as for f22
+                                strFoundText = LstFound.Items(intFound).Text
+                                For intProcess = 0 To LstProcess.Items.Count - 1
+                                    ' Folder segments are stripped one at a time, as for strNameA
                                     ' above, before the name is compared with the LstProcess
                                     ' entry, ignoring case.
-                                    ccrr1 = Replace(LstFound.Items(cc33).Text, "C:\", "")
-                                    Do While InStr(ccrr1, "\")
-                                        ccrr2 = Split(ccrr1, "\")(0)
-                                        ccrr1 = Replace(ccrr1, ccrr2 & "\", "", 1, 1)
+                                    strFoundName = Replace(LstFound.Items(intFound).Text, "C:\", "")
+                                    Do While InStr(strFoundName, "\")
+                                        strFoundFolder = Split(strFoundName, "\")(0)
+                                        strFoundName = Replace(strFoundName, strFoundFolder & "\", "", 1, 1)
                                         Application.DoEvents()
                                     Loop
-                                    If LCase(ccrr1) = LCase(LstProcess.Items(cc34).Text) Then
-                                        LstFound.Items(cc33).Text = "*" & cc23
+                                    If LCase(strFoundName) = LCase(LstProcess.Items(intProcess).Text) Then
+                                        LstFound.Items(intFound).Text = "*" & strFoundText
                                     End If
                                     Application.DoEvents()
                                 Next
