@@ -1318,23 +1318,23 @@ quick2:
         If LstFiles.Items.Count >= 2 Then
             LstFiles.Visible = True
             LstDupe.Visible = False
-            Dim strProcess1 As String
-            Dim strProcess As String
+            Dim strPairsDone As String
+            Dim strSizeA As String
             Dim lngProcess1 As Int32
             Dim lngProcess11 As Int32
-            Dim strProcessA As String
+            Dim strSizeB As String
             Dim lngProcess3 As Int32
-            Dim strProcess4 As String
-            Dim strProcess5 As String
-            Dim myFinfo As System.IO.FileInfo
-            Dim myFinfo2 As System.IO.FileInfo
+            Dim fileB As String
+            Dim fileA As String
+            Dim finfoA As System.IO.FileInfo
+            Dim finfoB As System.IO.FileInfo
             Dim strProcess6 As String
             Dim strProcess7 As String
             Dim str3 As String
             Dim str4 As String
-            Dim str1 As String
-            Dim str2 As String
-            Dim strProgress As String
+            Dim strKeyA As String
+            Dim strKeyB As String
+            Dim strKeyAReady As String
             Dim strChar As Int32
             Dim strCounter10 As String
             Dim strResults As String
@@ -1345,15 +1345,15 @@ quick2:
             strResults = 0
             lngProcess1 = 0
             lngProcess11 = 0
-            str2 = ""
-            str1 = ""
-            strProcess1 = "B"
+            strKeyB = ""
+            strKeyA = ""
+            strPairsDone = "B"
             pBar1.Value = 0
 
             lngProcess3 = 0
-            strProgress = "B"
+            strKeyAReady = "B"
 
-            strProcess1 = "B"
+            strPairsDone = "B"
             strCount = Format(LstFiles.Items.Count, "###,###,###,###,###,###,###,###,###,###,###,###")
             lblFiles.Text = "Total Files: " & strCount
 
@@ -1367,10 +1367,10 @@ quick2:
             ' lngProcess11 runs over all indices; it wraps to 0 at the end, which advances
             ' lngProcess1. Both (a, b) and (b, a) are compared, and Stage C drops the reversed
             ' rows.
-            Do While strProcess1 <> "A"
+            Do While strPairsDone <> "A"
 
-                strProcess5 = LstFiles.Items.Item(lngProcess1).Text
-                strProcess4 = LstFiles.Items.Item(lngProcess11).Text
+                fileA = LstFiles.Items.Item(lngProcess1).Text
+                fileB = LstFiles.Items.Item(lngProcess11).Text
 
                 ' Steps past the self pair. The test compares path text, not indices. When
                 ' lngProcess1 is the last index there is nowhere to step to, so the file is
@@ -1380,14 +1380,14 @@ quick2:
                     If lngProcess11 <> LstFiles.Items.Count - 1 Then
 
                         lngProcess11 = lngProcess11 + 1
-                        strProcess5 = LstFiles.Items.Item(lngProcess1).Text
-                        strProcess4 = LstFiles.Items.Item(lngProcess11).Text
+                        fileA = LstFiles.Items.Item(lngProcess1).Text
+                        fileB = LstFiles.Items.Item(lngProcess11).Text
                         If lngProcess11 = LstFiles.Items.Count Then
-                            strProgress = "B"
+                            strKeyAReady = "B"
                             lngProcess11 = 0
                             lngProcess1 = lngProcess1 + 1
                             If lngProcess1 = LstFiles.Items.Count Then
-                                strProcess1 = "A"
+                                strPairsDone = "A"
                                 lngProcess1 = 0
                             End If
                         End If
@@ -1397,7 +1397,7 @@ quick2:
                 ' Strips "C:\" and then each leading folder segment in turn until no backslash
                 ' remains. For example, "C:\Windows\System32\a.dll" ends as "a.dll". The result
                 ' is used only for the status text.
-                strProcess6 = strProcess5
+                strProcess6 = fileA
                 strProcess7 = Replace(strProcess6, "C:\", "", 1, -1, vbBinaryCompare)
                 strProcess6 = strProcess7
                 Do While InStr(strProcess6, "\") <> 0
@@ -1405,7 +1405,7 @@ quick2:
                     strProcess6 = Replace(strProcess6, strProcess7 & "\", "", 1, 1, vbBinaryCompare)
                     Application.DoEvents()
                 Loop
-                str3 = strProcess4
+                str3 = fileB
                 str4 = Replace(str3, "C:\", "", 1, -1, vbBinaryCompare)
                 str3 = str4
                 Do While InStr(str3, "\") <> 0
@@ -1417,10 +1417,10 @@ quick2:
 
                 ' File sizes are read for every pair. With optC they set how many bytes each
                 ' key covers.
-                myFinfo = My.Computer.FileSystem.GetFileInfo(strProcess5)
-                strProcess = myFinfo.Length
-                myFinfo2 = My.Computer.FileSystem.GetFileInfo(strProcess4)
-                strProcessA = myFinfo2.Length
+                finfoA = My.Computer.FileSystem.GetFileInfo(fileA)
+                strSizeA = finfoA.Length
+                finfoB = My.Computer.FileSystem.GetFileInfo(fileB)
+                strSizeB = finfoB.Length
                 strCount = CLng(LstFiles.Items.Count) * LstFiles.Items.Count - LstFiles.Items.Count
 
                 ' Sets how many leading bytes form each key: 1000 for optM, 10000 for optH, or
@@ -1430,31 +1430,31 @@ quick2:
                 ' first pair, so no bytes are read, both keys are empty and the pair matches.
                 If optM.Checked Then strChar = 1000
                 If optH.Checked Then strChar = 10000
-                If optC.Checked Then strChar = myFinfo.Length
+                If optC.Checked Then strChar = finfoA.Length
 
                 lngNumber = 0
-                ' str1 is cached for the current first file. strProgress becomes "A" only when
+                ' strKeyA is cached for the current first file. strKeyAReady becomes "A" only when
                 ' the byte loop stops at the strChar limit, and it is reset to "B" whenever
                 ' lngProcess1 advances. A file no longer than the limit is therefore re-read
                 ' for every pair, and with optC that is every file.
-                If strProgress <> "A" Then
-                    str1 = ""
+                If strKeyAReady <> "A" Then
+                    strKeyA = ""
 
                     ' The key is every byte's decimal value in three digits, concatenated.
                     ' For example, bytes 72 and 105 give "072105". ReadAllBytes loads the whole
                     ' file into memory even when only the first strChar bytes are used.
-                    For Each bytByte In My.Computer.FileSystem.ReadAllBytes(strProcess5)
+                    For Each bytByte In My.Computer.FileSystem.ReadAllBytes(fileA)
                         strText = Format(bytByte, "000")
                         If lngNumber < strChar Then
-                            str1 = str1 + strText
+                            strKeyA = strKeyA + strText
                             lngNumber = lngNumber + 1
                             If strCancel = 1 Then
                                 Exit Sub
                             End If
                         Else
-                            ' Marks str1 as complete for this first file, so the later pairs
+                            ' Marks strKeyA as complete for this first file, so the later pairs
                             ' with the same lngProcess1 skip this read.
-                            strProgress = "A"
+                            strKeyAReady = "A"
                             Exit For
 
                         End If
@@ -1462,7 +1462,7 @@ quick2:
                     Next bytByte
                 End If
 
-                str2 = ""
+                strKeyB = ""
 
                 strCounter10 = 0
 
@@ -1470,7 +1470,7 @@ quick2:
                 If optH.Checked Then strChar = 10000
                 ' With optC the second file is read to its own length, not to the first file's
                 ' length.
-                If optC.Checked Then strChar = myFinfo2.Length
+                If optC.Checked Then strChar = finfoB.Length
 
                 ' Names over 14 characters are cut to 7 characters plus "...". For example,
                 ' "explorerframe.dll" (17 characters) shows as "explore...".
@@ -1479,10 +1479,10 @@ quick2:
 
                 lblStatus.Text = "Stage B: Comparing " & strProcess6 & " -> " & str3
 
-                For Each bytByte In My.Computer.FileSystem.ReadAllBytes(strProcess4)
+                For Each bytByte In My.Computer.FileSystem.ReadAllBytes(fileB)
                     strText = Format(bytByte, "000")
                     If strCounter10 < strChar Then
-                        str2 = str2 + strText
+                        strKeyB = strKeyB + strText
                         strCounter10 = strCounter10 + 1
                         If strCancel = 1 Then
                             Exit Sub
@@ -1510,18 +1510,18 @@ quick2:
                 ' back explicitly.
                 If strResults2 = "" Then strResults2 = 0
                 lblProgress.Text = "Completed: " & strResults2 & " of " & strDeci & " combinations."
-                ' Combined with the equality test below, this reduces to str1 = str2. Equal
+                ' Combined with the equality test below, this reduces to strKeyA = strKeyB. Equal
                 ' non-empty keys pass the first half and two empty keys pass the second. Two
                 ' zero-length files therefore each give an empty key and are reported as a
                 ' match.
-                If str1 <> "" Or str2 = "" Then
-                    If str1 = str2 Then
-                        If strProcess5 <> strProcess4 Then
+                If strKeyA <> "" Or strKeyB = "" Then
+                    If strKeyA = strKeyB Then
+                        If fileA <> fileB Then
 
                             ' The pair is added checked, with the second file's path as a
                             ' sub-item.
-                            LstFound.Items.Add(strProcess5, 1)
-                            LstFound.Items(LstFound.Items.Count - 1).SubItems.Add(strProcess4)
+                            LstFound.Items.Add(fileA, 1)
+                            LstFound.Items(LstFound.Items.Count - 1).SubItems.Add(fileB)
 
                             LstFound.Items(LstFound.Items.Count - 1).Checked = True
                             ' The item is removed and re-inserted at the same index with image
@@ -1529,7 +1529,7 @@ quick2:
                             ' points at this file.
                             myStringCount = LstFiles.Items.Item(lngProcess1).SubItems(1).Text
                             LstFiles.Items.Item(lngProcess1).Remove()
-                            LstFiles.Items.Insert(lngProcess1, strProcess5, 0)
+                            LstFiles.Items.Insert(lngProcess1, fileA, 0)
                             LstFiles.Items.Item(lngProcess1).SubItems.Add(myStringCount)
 
                             lngProcess3 = lngProcess3 + 1
@@ -1543,13 +1543,13 @@ quick2:
                 If lngProcess11 = LstFiles.Items.Count Then
                     myStringCount = LstFiles.Items.Item(lngProcess1).SubItems(1).Text
                     LstFiles.Items.Item(lngProcess1).Remove()
-                    LstFiles.Items.Insert(lngProcess1, strProcess5, 0)
+                    LstFiles.Items.Insert(lngProcess1, fileA, 0)
                     LstFiles.Items.Item(lngProcess1).SubItems.Add(myStringCount)
-                    strProgress = "B"
+                    strKeyAReady = "B"
                     lngProcess11 = 0
                     lngProcess1 = lngProcess1 + 1
                     If lngProcess1 = LstFiles.Items.Count Then
-                        strProcess1 = "A"
+                        strPairsDone = "A"
                         lngProcess1 = 0
                     End If
 
