@@ -140,7 +140,7 @@ Partial Class TranscriptiScan
         Me.ofd1 = New System.Windows.Forms.OpenFileDialog
         Me.tmrReminder = New System.Windows.Forms.Timer(Me.components)
         Me.tmrBG = New System.Windows.Forms.Timer(Me.components)
-        Me.tmrA = New System.Windows.Forms.Timer(Me.components)
+        Me.tmrHide = New System.Windows.Forms.Timer(Me.components)
         Me.TabPage2.SuspendLayout()
         Me.TabControl1.SuspendLayout()
         Me.TabPage3.SuspendLayout()
@@ -1210,9 +1210,9 @@ Partial Class TranscriptiScan
         Me.tmrBG.Enabled = True
         Me.tmrBG.Interval = 1
         '
-        'tmrA
+        'tmrHide
         '
-        Me.tmrA.Interval = 500
+        Me.tmrHide.Interval = 500
         '
         'TranscriptiScan
         '

@@ -264,11 +264,11 @@ Partial Public Class TranscriptiScan
             If Environment.TickCount <= 50000 Then
 
                 If chkBG.CheckState = CheckState.Checked Then
-                    ' Hides to the tray only when chkBG is checked. tmrA then finishes the hidden
+                    ' Hides to the tray only when chkBG is checked. tmrHide then finishes the hidden
                     ' start.
                     Me.Visible = False
                     n1.Visible = True
-                    tmrA.Enabled = True
+                    tmrHide.Enabled = True
                 End If
             Else
                 ' Opacity is clamped to 1.0, so this shows the form fully opaque.
@@ -287,11 +287,11 @@ Partial Public Class TranscriptiScan
     ''' Stops both timers so the boot check runs no further after the first hidden start. Opacity is
     ''' restored while the form stays hidden.
     ''' </summary>
-    Private Sub tmrA_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrA.Tick
+    Private Sub tmrHide_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrHide.Tick
         Me.Visible = False
         Me.Opacity = 100
         tmrBG.Enabled = False
-        tmrA.Enabled = False
+        tmrHide.Enabled = False
 
 
     End Sub

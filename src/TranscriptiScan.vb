@@ -41,7 +41,7 @@ Partial Public Class TranscriptiScan
     Friend WithEvents ColumnHeader15 As System.Windows.Forms.ColumnHeader
     Friend WithEvents Label13 As System.Windows.Forms.Label
     Friend WithEvents tmrBG As System.Windows.Forms.Timer
-    Friend WithEvents tmrA As System.Windows.Forms.Timer
+    Friend WithEvents tmrHide As System.Windows.Forms.Timer
     Friend WithEvents Label14 As System.Windows.Forms.Label
     Friend WithEvents img1 As System.Windows.Forms.ImageList
 
